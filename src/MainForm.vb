@@ -1,0 +1,531 @@
+Imports System.IO
+Imports System.Xml.Serialization
+
+Partial Public Class MainForm
+    Inherits System.Windows.Forms.Form
+    Private Sub InitializeComponent()
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(MainForm))
+        Me.PictureBox1 = New System.Windows.Forms.PictureBox
+        Me.PictureBox2 = New System.Windows.Forms.PictureBox
+        Me.MainMenu1 = New System.Windows.Forms.MainMenu
+        Me.MenuItem1 = New System.Windows.Forms.MenuItem
+        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.MenuItem3 = New System.Windows.Forms.MenuItem
+        Me.MenuItem4 = New System.Windows.Forms.MenuItem
+        Me.MenuItem6 = New System.Windows.Forms.MenuItem
+        Me.MenuItem7 = New System.Windows.Forms.MenuItem
+        Me.MenuItem8 = New System.Windows.Forms.MenuItem
+        Me.MenuItem9 = New System.Windows.Forms.MenuItem
+        Me.MenuItem10 = New System.Windows.Forms.MenuItem
+        Me.MenuItem24 = New System.Windows.Forms.MenuItem
+        Me.MenuItem25 = New System.Windows.Forms.MenuItem
+        Me.MenuItem11 = New System.Windows.Forms.MenuItem
+        Me.MenuItem12 = New System.Windows.Forms.MenuItem
+        Me.MenuItem13 = New System.Windows.Forms.MenuItem
+        Me.MenuItem14 = New System.Windows.Forms.MenuItem
+        Me.MenuItem15 = New System.Windows.Forms.MenuItem
+        Me.MenuItem16 = New System.Windows.Forms.MenuItem
+        Me.MenuItem17 = New System.Windows.Forms.MenuItem
+        Me.MenuItem19 = New System.Windows.Forms.MenuItem
+        Me.MenuItem18 = New System.Windows.Forms.MenuItem
+        Me.CharTimer = New System.Windows.Forms.Timer
+        Me.Timer1 = New System.Windows.Forms.Timer
+        Me.Timer2 = New System.Windows.Forms.Timer
+        Me.MoveTimer = New System.Windows.Forms.Timer
+        Me.PictureBox3 = New System.Windows.Forms.PictureBox
+        Me.PictureBox4 = New System.Windows.Forms.PictureBox
+        Me.PictureBox5 = New System.Windows.Forms.PictureBox
+        Me.PictureBox6 = New System.Windows.Forms.PictureBox
+        Me.PictureBox7 = New System.Windows.Forms.PictureBox
+        Me.PictureBox8 = New System.Windows.Forms.PictureBox
+        Me.HeroMoveTimer = New System.Windows.Forms.Timer
+        Me.MessageTimer = New System.Windows.Forms.Timer
+        Me.FireTimer = New System.Windows.Forms.Timer
+        Me.RegTimer = New System.Windows.Forms.Timer
+        '
+        'PictureBox1
+        '
+        Me.PictureBox1.Location = New System.Drawing.Point(0, 24)
+        Me.PictureBox1.Size = New System.Drawing.Size(636, 156)
+        '
+        'PictureBox2
+        '
+        Me.PictureBox2.Image = CType(resources.GetObject("PictureBox2.Image"), System.Drawing.Image)
+        Me.PictureBox2.Location = New System.Drawing.Point(164, 28)
+        Me.PictureBox2.Size = New System.Drawing.Size(64, 64)
+        '
+        'MainMenu1
+        '
+        Me.MainMenu1.MenuItems.Add(Me.MenuItem1)
+        Me.MainMenu1.MenuItems.Add(Me.MenuItem10)
+        Me.MainMenu1.MenuItems.Add(Me.MenuItem15)
+        '
+        'MenuItem1
+        '
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem2)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem3)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem4)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem6)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem7)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem8)
+        Me.MenuItem1.MenuItems.Add(Me.MenuItem9)
+        Me.MenuItem1.Text = "File"
+        '
+        'MenuItem2
+        '
+        Me.MenuItem2.Text = "New game"
+        '
+        'MenuItem3
+        '
+        Me.MenuItem3.Text = "-"
+        '
+        'MenuItem4
+        '
+        Me.MenuItem4.Text = "Restore game"
+        '
+        'MenuItem6
+        '
+        Me.MenuItem6.Text = "-"
+        '
+        'MenuItem7
+        '
+        Me.MenuItem7.Text = "Preferences"
+        '
+        'MenuItem8
+        '
+        Me.MenuItem8.Text = "-"
+        '
+        'MenuItem9
+        '
+        Me.MenuItem9.Text = "Exit"
+        '
+        'MenuItem10
+        '
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem24)
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem25)
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem11)
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem12)
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem13)
+        Me.MenuItem10.MenuItems.Add(Me.MenuItem14)
+        Me.MenuItem10.Text = "View"
+        '
+        'MenuItem24
+        '
+        Me.MenuItem24.Text = "Find hero"
+        '
+        'MenuItem25
+        '
+        Me.MenuItem25.Text = "-"
+        '
+        'MenuItem11
+        '
+        Me.MenuItem11.Text = "Info"
+        '
+        'MenuItem12
+        '
+        Me.MenuItem12.Text = "Inventory"
+        '
+        'MenuItem13
+        '
+        Me.MenuItem13.Text = "Quest"
+        '
+        'MenuItem14
+        '
+        Me.MenuItem14.Text = "History"
+        '
+        'MenuItem15
+        '
+        Me.MenuItem15.MenuItems.Add(Me.MenuItem16)
+        Me.MenuItem15.MenuItems.Add(Me.MenuItem17)
+        Me.MenuItem15.MenuItems.Add(Me.MenuItem19)
+        Me.MenuItem15.MenuItems.Add(Me.MenuItem18)
+        Me.MenuItem15.Text = "Help"
+        '
+        'MenuItem16
+        '
+        Me.MenuItem16.Text = "Help"
+        '
+        'MenuItem17
+        '
+        Me.MenuItem17.Text = "About"
+        '
+        'MenuItem19
+        '
+        Me.MenuItem19.Text = "-"
+        '
+        'MenuItem18
+        '
+        Me.MenuItem18.Text = "Register"
+        '
+        'CharTimer
+        '
+        Me.CharTimer.Interval = 450
+        '
+        'Timer1
+        '
+        Me.Timer1.Interval = 10000
+        '
+        'Timer2
+        '
+        Me.Timer2.Interval = 2000
+        '
+        'MoveTimer
+        '
+        Me.MoveTimer.Interval = 1
+        '
+        'PictureBox3
+        '
+        Me.PictureBox3.Image = CType(resources.GetObject("PictureBox3.Image"), System.Drawing.Image)
+        Me.PictureBox3.Location = New System.Drawing.Point(136, 164)
+        Me.PictureBox3.Size = New System.Drawing.Size(16, 16)
+        '
+        'PictureBox4
+        '
+        Me.PictureBox4.Image = CType(resources.GetObject("PictureBox4.Image"), System.Drawing.Image)
+        Me.PictureBox4.Location = New System.Drawing.Point(152, 164)
+        Me.PictureBox4.Size = New System.Drawing.Size(16, 16)
+        '
+        'PictureBox5
+        '
+        Me.PictureBox5.Image = CType(resources.GetObject("PictureBox5.Image"), System.Drawing.Image)
+        Me.PictureBox5.Location = New System.Drawing.Point(168, 164)
+        Me.PictureBox5.Size = New System.Drawing.Size(16, 16)
+        '
+        'PictureBox6
+        '
+        Me.PictureBox6.Image = CType(resources.GetObject("PictureBox6.Image"), System.Drawing.Image)
+        Me.PictureBox6.Location = New System.Drawing.Point(184, 164)
+        Me.PictureBox6.Size = New System.Drawing.Size(16, 16)
+        '
+        'PictureBox7
+        '
+        Me.PictureBox7.Image = CType(resources.GetObject("PictureBox7.Image"), System.Drawing.Image)
+        Me.PictureBox7.Location = New System.Drawing.Point(200, 164)
+        Me.PictureBox7.Size = New System.Drawing.Size(16, 16)
+        '
+        'PictureBox8
+        '
+        Me.PictureBox8.Image = CType(resources.GetObject("PictureBox8.Image"), System.Drawing.Image)
+        Me.PictureBox8.Location = New System.Drawing.Point(216, 164)
+        Me.PictureBox8.Size = New System.Drawing.Size(16, 16)
+        '
+        'HeroMoveTimer
+        '
+        Me.HeroMoveTimer.Interval = 225
+        '
+        'MessageTimer
+        '
+        Me.MessageTimer.Interval = 3000
+        '
+        'FireTimer
+        '
+        Me.FireTimer.Interval = 2000
+        '
+        'RegTimer
+        '
+        Me.RegTimer.Interval = 120000
+        '
+        'MainForm
+        '
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
+        Me.BackColor = System.Drawing.Color.Black
+        Me.ClientSize = New System.Drawing.Size(232, 182)
+        Me.Controls.Add(Me.PictureBox8)
+        Me.Controls.Add(Me.PictureBox7)
+        Me.Controls.Add(Me.PictureBox6)
+        Me.Controls.Add(Me.PictureBox5)
+        Me.Controls.Add(Me.PictureBox4)
+        Me.Controls.Add(Me.PictureBox3)
+        Me.Controls.Add(Me.PictureBox2)
+        Me.Controls.Add(Me.PictureBox1)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.Menu = Me.MainMenu1
+        Me.Text = "MainForm"
+        Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
+
+    End Sub
+#Region "FORM REGION"
+    ''' <summary>
+    ''' Application.Run returns only when the form it runs is closed.
+    ''' </summary>
+    Shared Sub Main()
+        Application.Run(myMainForm)
+    End Sub
+
+    ''' <summary>
+    ''' The load runs in this order: platform flag, sprites, map visibility, new game, load, and
+    ''' then the registration prompt. Sprites must be loaded before the game state that uses them is
+    ''' set up.
+    ''' </summary>
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ' Con.WinCE is set on both branches, so it never keeps an earlier value.
+        If isWinCE() Then
+            Con.WinCE = True
+        Else
+            Con.WinCE = False
+        End If
+        Me.Text = Con.AppName
+        ' The low and high keys are both white, so only pure white pixels fall in the transparent
+        ' key range.
+        Con.m_mattr.SetColorKey(Color.White, Color.White)
+        ' Manifest resource names are the root namespace plus the file name. A renamed or missing
+        ' bitmap yields no stream, and New Bitmap then throws, which ends the load. Each stream is
+        ' left open because GDI+ may read from it for the life of the bitmap.
+        Dim bm_pill As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pill.bmp"))
+        Im_pill = bm_pill
+        Dim bm_life As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.life.bmp"))
+        Im_life = bm_life
+        Dim bm_magic As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic.bmp"))
+        Im_magic = bm_magic
+        Dim bm_gold As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.gold.bmp"))
+        Im_gold = bm_gold
+        Dim bm_growth As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.growth.bmp"))
+        Im_growth = bm_growth
+        Dim bm_green As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.green.bmp"))
+        Im_green = bm_green
+        Dim bm_rock As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.rock.bmp"))
+        Im_rock = bm_rock
+        Dim bm_back1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back1.bmp"))
+        Im_Back1 = bm_back1
+        Dim bm_back3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back3.bmp"))
+        Im_Back3 = bm_back3
+        Dim bm_back4 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back4.bmp"))
+        Im_Back4 = bm_back4
+        Dim bm_back5 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back5.bmp"))
+        Im_Back5 = bm_back5
+        Dim bm_door As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.door.bmp"))
+        Im_door = bm_door
+        Dim bm_back2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back2.bmp"))
+        Im_Back2 = bm_back2
+        Dim bm_cust As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.cust.bmp"))
+        Im_Cust = bm_cust
+        Dim bm_wallv As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallv.bmp"))
+        Im_wallv = bm_wallv
+        Dim bm_wallg As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallg.bmp"))
+        Im_wallg = bm_wallg
+        Dim bm_wallc As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallc.bmp"))
+        Im_wallc = bm_wallc
+        Dim bm_heroright As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroright.bmp"))
+        Im_heroright = bm_heroright
+        Dim bm_heroleft As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroleft.bmp"))
+        Im_heroleft = bm_heroleft
+        Dim bm_heroup As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroup.bmp"))
+        Im_heroup = bm_heroup
+        Dim bm_herodown As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.herodown.bmp"))
+        Im_herodown = bm_herodown
+        Dim bm_dead As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dead.bmp"))
+        Im_dead = bm_dead
+        Dim bm_ammo1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo1.bmp"))
+        Im_ammo1 = bm_ammo1
+        Dim bm_ammo2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo2.bmp"))
+        Im_ammo2 = bm_ammo2
+        Dim bm_ammo3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo3.bmp"))
+        Im_ammo3 = bm_ammo3
+        Dim bm_shield1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shield1.bmp"))
+        Im_shield1 = bm_shield1
+        Dim bm_magic1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic1.bmp"))
+        Im_magic1 = bm_magic1
+        Dim bm_magic2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic2.bmp"))
+        Im_magic2 = bm_magic2
+        Dim bm_magic3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic3.bmp"))
+        Im_magic3 = bm_magic3
+        Dim bm_magic4 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic4.bmp"))
+        Im_magic4 = bm_magic4
+        Dim bm_bld1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.bld1.bmp"))
+        Im_bld1 = bm_bld1
+        Dim bm_hole1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole1.bmp"))
+        Im_hole1 = bm_hole1
+        Dim bm_hole2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole2.bmp"))
+        Im_hole2 = bm_hole2
+        Dim bm_hole3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole3.bmp"))
+        Im_hole3 = bm_hole3
+        Dim bm_quest As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.quest.bmp"))
+        Im_quest = bm_quest
+        ' Reusing bim is harmless, because each New Bitmap creates a separate object and each Im_
+        ' field keeps its own.
+        Dim bim As Bitmap
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrc.bmp"))
+        Im_pyrc = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrcc.bmp"))
+        Im_pyrcc = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrgb.bmp"))
+        Im_pyrgb = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrb.bmp"))
+        Im_pyrrb = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrt.bmp"))
+        Im_pyrrt = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvl.bmp"))
+        Im_pyrvl = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvr.bmp"))
+        Im_pyrvr = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.inpyr.bmp"))
+        Im_inpyr = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfright.bmp"))
+        Im_wolfright = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfleft.bmp"))
+        Im_wolfleft = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfup.bmp"))
+        Im_wolfup = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfdown.bmp"))
+        Im_wolfdown = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratright.bmp"))
+        Im_ratright = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratleft.bmp"))
+        Im_ratleft = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratup.bmp"))
+        Im_ratup = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratdown.bmp"))
+        Im_ratdown = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanright.bmp"))
+        Im_turanright = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanleft.bmp"))
+        Im_turanleft = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanup.bmp"))
+        Im_turanup = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turandown.bmp"))
+        Im_turandown = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeright.bmp"))
+        Im_snakeright = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeleft.bmp"))
+        Im_snakeleft = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeup.bmp"))
+        Im_snakeup = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakedown.bmp"))
+        Im_snakedown = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magright.bmp"))
+        Im_magright = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magleft.bmp"))
+        Im_magleft = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magup.bmp"))
+        Im_magup = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magdown.bmp"))
+        Im_magdown = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.home.bmp"))
+        Im_home = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shop.bmp"))
+        Im_shop = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stop.bmp"))
+        Im_stop = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hidden.bmp"))
+        Im_hidden = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wall.bmp"))
+        Im_wall = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.teleport.bmp"))
+        Im_teleport = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall.bmp"))
+        Im_dwall = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall2.bmp"))
+        Im_dwall2 = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dstone.bmp"))
+        Im_dstone = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dtorch.bmp"))
+        Im_dtorch = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dring.bmp"))
+        Im_dring = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stair.bmp"))
+        Im_stair = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.water.bmp"))
+        Im_water = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dcheat.bmp"))
+        Im_dcheat = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pauk.bmp"))
+        Im_pauk = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire1.bmp"))
+        Im_fire1 = bim
+        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire.bmp"))
+        Im_fire = bim
+        ' Con.ShowMap alone decides whether PictureBox2 is shown.
+        If Con.ShowMap Then
+            PictureBox2.Visible = True
+        Else
+            PictureBox2.Visible = False
+        End If
+        ' NewGame builds a full default state first, so it exists before LoadGame runs.
+        NewGame()
+        LoadGame()
+        ' Unregistered players get the Register dialog, and the game is saved only if the dialog
+        ' left Con.Registred set to True.
+        If Con.Registred = False Then
+            Dim reg As Register
+            reg = New Register
+            reg.ShowDialog()
+            If Con.Registred = True Then
+                SaveGame()
+            End If
+        End If
+    End Sub
+
+    Sub NewGame()
+        ' NewGame is True only while this method runs and is set back to False at the end.
+        Con.NewGame = True
+        Con.FillQuests()
+        ' A new game starts with quests filled but no quest taken, and NumActiveQuest set to 0.
+        Con.HaveQuest = False
+        Con.NumActiveQuest = 0
+        Con.Money = 150
+        ' The bounds are 0 to 6, which gives seven slots. Every index up to 6 is filled below; an
+        ' empty slot would stay Nothing.
+        ReDim Objects.ShopObjects(6)
+        Objects.ShopObjects(0) = New Ammo1
+        Objects.ShopObjects(1) = New Ammo2
+        Objects.ShopObjects(2) = New Ammo3
+        Objects.ShopObjects(3) = New Shield1
+        Objects.ShopObjects(4) = New Magic1
+        Objects.ShopObjects(5) = New Magic2
+        Objects.ShopObjects(6) = New Magic4
+        ' The current shop list starts empty for every new game.
+        Objects.ShopObjectsCurrent = New ArrayList
+        ' The hero starts with exactly one object, which is also made the active fire below.
+        ReDim Con.myHero.Objects(0)
+        Con.myHero.Objects(0) = New Ammo1
+        ' ActiveFire refers to the same object stored in the inventory, not a separate one.
+        Con.ActiveFire = Con.myHero.Objects(0)
+        Con.ActiveShield = Nothing
+        Con.ActiveMagic = Nothing
+        ' ActiveGame stays False while the state is rebuilt and only becomes True once every
+        ' default and timer is set.
+        Con.ActiveGame = False
+
+        Con.FirstMap = True
+        Con.myHero.IsAttack = False
+        Con.myHero.IsMoving = False
+        ' Randomize(0) seeds the generator before the energy values below are drawn. Rnd can
+        ' return a different sequence after the same seed unless Rnd is first called with a
+        ' negative argument, so equal starting energies across new games are not guaranteed.
+        Randomize(0)
+        ' The first map uses random value 0 at world position 0,0.
+        Con.RandValue = 0
+        Con.WorldX = 0
+        Con.WorldY = 0
+        ' The world table gets 3 rows and 1 column and drops any earlier entries. Column 0 is the
+        ' starting map: row 0 holds its X, row 1 its Y and row 2 its RandValue.
+        ReDim Con.World(2, 0)
+        Con.World(2, 0) = Con.RandValue
+        Con.World(0, 0) = Con.WorldX
+        Con.World(1, 0) = Con.WorldY
+        ' The history text starts empty for each new game.
+        Con.History = ""
+        Con.myHero.Rotate = Characters.RotateC.Right
+        ' Rnd returns a value from 0 up to but not including 1, so MoveEnergy starts between 1200
+        ' and just under 1600 before any conversion the property applies. For example, Rnd = 0.5
+        ' gives 1200 + 200 = 1400.
+        Con.myHero.MoveEnergy = 1200 + Rnd() * 400
+        ' LifeEnergy starts between 100 and just under 150.
+        Con.myHero.LifeEnergy = 100 + Rnd() * 50
+        ' MagicEnergy starts between 50 and just under 75.
+        Con.myHero.MagicEnergy = 50 + Rnd() * 25
+        Con.myHero.Experience = 0
+        ' These are Windows Forms timers, which tick on the UI thread. None of them can tick
+        ' before this method returns, so the flags set after them are in place before the first
+        ' tick.
+        Timer1.Enabled = True
+        Timer2.Enabled = True
+        MoveTimer.Enabled = True
+        CharTimer.Enabled = True
+        HeroMoveTimer.Enabled = True
+        RegTimer.Enabled = True
+        Con.ActiveGame = True
+        Con.NewGame = False
+    End Sub
+#End Region
+End Class
