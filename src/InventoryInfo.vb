@@ -14,15 +14,15 @@ Public Class InventoryInfo
 
         ' Stats are read once on load and are not refreshed while the window stays open.
         cSO = Con.SelectedObject
-        LifeEnergy.Text = Attribute.LifeEnergy & CStr(cSO.LifeEnergy)
-        Weight.Text = Attribute.Weight & CStr(cSO.Weight)
-        Radius.Text = Attribute.Radius & CStr(cSO.Radius)
-        Power.Text = Attribute.Power & CStr(cSO.Power)
-        Money.Text = Attribute.Money & CStr(cSO.Money)
-        ObjExp.Text = Attribute.ObjExp & CStr(cSO.Experience)
+        LifeEnergy.Text = Strings.LifeEnergy & CStr(cSO.LifeEnergy)
+        Weight.Text = Strings.Weight & CStr(cSO.Weight)
+        Radius.Text = Strings.Radius & CStr(cSO.Radius)
+        Power.Text = Strings.Power & CStr(cSO.Power)
+        Money.Text = Strings.Money & CStr(cSO.Money)
+        ObjExp.Text = Strings.ObjExp & CStr(cSO.Experience)
         SelectedObject.Text = cSO.Description
         LongDescription.Text = cSO.LongDescription
-        Magic.Text = Attribute.MagicEnergy & CStr(cSO.MagicEnergy)
+        Magic.Text = Strings.MagicEnergy & CStr(cSO.MagicEnergy)
     End Sub
 
     ''' <summary>

@@ -596,7 +596,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Private Sub MainForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub MainForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
 
         ' Arrow keys only set flags; the Hero movers clear them when they run.
         Select Case e.KeyCode

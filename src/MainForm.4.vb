@@ -1,7 +1,7 @@
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub MainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         If e.KeyCode = Keys.I Then Inventory()
         If e.KeyCode = Keys.Q Then QuestsShow()
         If e.KeyCode = Keys.H Then History()
@@ -222,7 +222,7 @@ Partial Public Class MainForm
     ''' All game timers stop while the window is inactive, so no regeneration or enemy moves happen
     ''' in the background.
     ''' </summary>
-    Private Sub MainForm_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
         Timer1.Enabled = False
         Timer2.Enabled = False
         MoveTimer.Enabled = False
@@ -234,7 +234,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' RegTimer is enabled here too, even though the death handler does not disable it.
     ''' </summary>
-    Private Sub MainForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         Timer1.Enabled = True
         Timer2.Enabled = True
         MoveTimer.Enabled = True

@@ -280,7 +280,7 @@ Partial Public Class MainForm
         Me.About()
     End Sub
 
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         PictureBox1.Left = 0
         If isWinCE() And Not isHPC() Then

@@ -4,6 +4,13 @@ Partial Public Class MainForm
 
 #Region " Windows Form Designer generated code "
 
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
 
 #End Region
 
@@ -570,7 +577,7 @@ Partial Public Class MainForm
 
 
         Dim XX, YY As Integer
-        Dim MyTemp As Objects
+        Dim MyTemp As Unit
 
 
         ' Next(Length - 3) + 1 keeps positions in 1..Length-3. CInt rounds half to even, so a

@@ -43,7 +43,7 @@ Public Class TextViewer
             Dim SplitString() As String = Split(ListItem, " ")
             ' Sentence-ending lines keep normal spacing, so a paragraph's last line is not
             ' stretched.
-            If Strings.Right(ListItem, 1) = "." Or Strings.Right(ListItem, 1) = "!" Or Strings.Right(ListItem, 1) = "?" Then
+            If Microsoft.VisualBasic.Right(ListItem, 1) = "." Or Microsoft.VisualBasic.Right(ListItem, 1) = "!" Or Microsoft.VisualBasic.Right(ListItem, 1) = "?" Then
                 SpLen = gr.MeasureString(" ", fnt).Width
             Else
 
@@ -66,8 +66,8 @@ Public Class TextViewer
             For j = 0 To SplitString.GetUpperBound(0)
                 Dim PartofString As String = SplitString(j)
                 ' A leading "***" marks a tab; it is not drawn but its width is left blank.
-                If Strings.Left(PartofString, 3) = "***" Then
-                    PartofString = Strings.Right(PartofString, Len(PartofString) - 3)
+                If Microsoft.VisualBasic.Left(PartofString, 3) = "***" Then
+                    PartofString = Microsoft.VisualBasic.Right(PartofString, Len(PartofString) - 3)
                     xpos += gr.MeasureString("***", fnt).Width
                 End If
                 e.Graphics.DrawString(PartofString, fnt, br, xpos, ypos)
