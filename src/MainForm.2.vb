@@ -150,6 +150,8 @@ Partial Public Class MainForm
             Next
         Next
 
+        Water()
+
         ' One wall instance of each kind is shared by every frame cell.
         Dim Wv As New Wallv
         Dim Wg As New Wallg
