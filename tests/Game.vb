@@ -59,7 +59,8 @@ Public Module Game
     End Function
 
     ''' <summary>
-    ''' Runs Body on the UI thread and lists the modal windows it opened, each first given to Answer.
+    ''' Runs Body on the UI thread and lists the modal windows it opened, each first given to Answer
+    ''' outside the timer's tick, so that a window the answer opens is answered too.
     ''' The game's timers are stopped afterwards.
     ''' </summary>
     Public Function Run(ByVal Body As Action, Optional ByVal Answer As Action(Of Form) = Nothing) As List(Of Form)
@@ -73,12 +74,14 @@ Public Module Game
                                                  For Each F As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                                      If F.Modal AndAlso Not Seen.Contains(F) Then
                                                          Seen.Add(F)
-                                                         Try
-                                                             If Answer IsNot Nothing Then Answer(F)
-                                                         Catch ex As Exception
-                                                             If Failure Is Nothing Then Failure = ex
-                                                         End Try
-                                                         If F.DialogResult = DialogResult.None Then F.Close()
+                                                         F.BeginInvoke(New Action(Sub()
+                                                                                      Try
+                                                                                          If Answer IsNot Nothing Then Answer(F)
+                                                                                      Catch ex As Exception
+                                                                                          If Failure Is Nothing Then Failure = ex
+                                                                                      End Try
+                                                                                      If F.DialogResult = DialogResult.None Then F.Close()
+                                                                                  End Sub))
                                                      End If
                                                  Next
                                              End Sub
@@ -99,12 +102,13 @@ Public Module Game
     End Function
 
     ''' <summary>
-    ''' A new game at world (0, 0), unregistered, at the default unit size.
+    ''' A new game at world (0, 0), unregistered, at the default unit size and strength.
     ''' </summary>
     Public Sub Fresh()
         Run(Sub()
                 Con.Registred = False
                 Con.UnitSize = Con.TileSize
+                Hero.Streight = 80
                 Main.NewGame()
                 Main.NewMap(False)
             End Sub)
@@ -145,8 +149,8 @@ Public Module Game
         Raise(Target, "OnMouseUp", Args)
     End Sub
 
-    Private Sub Raise(ByVal Target As Control, ByVal Name As String, ByVal Args As EventArgs)
-        GetType(Control).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {Args})
+    Public Sub Raise(ByVal Target As Control, ByVal Name As String, ByVal Args As EventArgs)
+        Target.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {Args})
     End Sub
 
     ''' <summary>

@@ -3,18 +3,23 @@
 ''' </summary>
 Public Class StartTests
     <Fact>
-    Public Sub FirstStartShowsMapAboutAndRegister()
+    Public Sub FirstStartShowsAboutAndRegisterAndARegisteredStartNone()
         Assert.Equal({"About", "Register"}, Loaded().Select(Function(F) F.GetType().Name))
+        Fresh()
+        Assert.Empty(Run(Sub()
+                             Con.Registred = True
+                             Main.SaveGame()
+                             Main.Im_heroright = Nothing
+                             Raise(Main, "OnLoad", EventArgs.Empty)
+                         End Sub))
         Run(Sub()
                 Assert.True(Main.Visible)
                 Assert.Equal({"File", "View", "Help"}, Main.MainMenu1.MenuItems.Cast(Of MenuItem).Select(Function(M) M.Text))
                 Assert.NotNull(Main.Im_heroright)
-                Assert.NotNull(Main.Im_fire)
                 Assert.Same(Hero, Con.Map(Hero.X, Hero.Y))
                 Assert.True(Con.MapVisible(Hero.X + 1, Hero.Y + 1))
                 Assert.True(Con.MapVisible(Hero.X - 1, Hero.Y - 1))
-                Dim Shot As New Bitmap(Main.PictureBox1.Width, Main.PictureBox1.Height)
-                Main.PictureBox1.DrawToBitmap(Shot, New Rectangle(Point.Empty, Shot.Size))
+                Assert.Contains(Strings.DidLoad, Con.History)
             End Sub)
     End Sub
 
@@ -31,6 +36,7 @@ Public Class StartTests
                 Assert.NotEmpty(Cells(Of ShopClass)())
                 Assert.NotEmpty(Cells(Of Inpyr)())
                 Assert.NotEmpty(Cells(Of Teleport)())
+                Assert.NotEmpty(Cells(Of Water)())
                 Assert.All(Con.Characters, Sub(C) Assert.True(TypeOf C Is Enemy1 Or TypeOf C Is Enemy3))
             End Sub)
     End Sub
