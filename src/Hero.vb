@@ -11,7 +11,7 @@ Public Class Hero
     ''' or the tile is not InMove. Otherwise it moves him and reveals the eight surrounding tiles.
     ''' </summary>
     Public Function SetPosition(ByVal SetX As Integer, ByVal SetY As Integer) As Boolean
-        If MainForm.Con.Map(SetX, SetY) Is Nothing Then Return False
+        If SetX < 0 Or SetY < 0 Or SetX > MainForm.Con.Map.GetUpperBound(0) Or SetY > MainForm.Con.Map.GetUpperBound(0) OrElse MainForm.Con.Map(SetX, SetY) Is Nothing Then Return False
         If MoveEnergy <= 0 Then Return False
         ' Map is square (70 by 70), so the bound of dimension 0 is used for both axes.
         If (MainForm.Con.Map(SetX, SetY).InMove) And (SetX >= 0) And (SetY >= 0) And (SetX <= MainForm.Con.Map.GetUpperBound(0)) And (SetY <= MainForm.Con.Map.GetUpperBound(0)) Then

@@ -37,7 +37,7 @@ Public Class InventoryInfo
         ElseIf TypeOf so Is ObjectShield Then
             Con.ActiveShield = CType(so, ObjectShield)
         Else
-            Con.ActiveMagic = CType(so, ObjectMagic)
+            Con.ActiveMagic = TryCast(so, ObjectMagic)
         End If
     End Sub
 

@@ -11,9 +11,10 @@ Partial Public Class MainForm
     ''' made in the other, or every later field is misread.
     ''' </summary>
     Public Sub LoadGame()
+        Dim fs As FileStream = Nothing
         Try
             Dim curdir As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName)
-            Dim fs As New FileStream(curdir + "\save.sav", FileMode.Open, FileAccess.Read)
+            fs = New FileStream(curdir + "\save.sav", FileMode.Open, FileAccess.Read)
             Dim r As New BinaryReader(fs)
             Dim intActvie As Integer
             Con.RandValue = r.ReadInt32()
@@ -73,7 +74,7 @@ Partial Public Class MainForm
             ReDim Con.myHero.Objects(intCount)
             For i As Integer = 0 To intCount
                 Con.myHero.Objects(i) = GetObjByNum(r.ReadInt32())
-                Con.myHero.Objects(i).UseCount = r.ReadInt32()
+                If Con.myHero.Objects(i) Is Nothing Then r.ReadInt32() Else Con.myHero.Objects(i).UseCount = r.ReadInt32()
                 intActvie = r.ReadInt32()
                 ' Codes 1, 2 and 3 mark the active fire, shield and magic item. Any other code
                 ' leaves the slot inactive.
@@ -108,6 +109,7 @@ Partial Public Class MainForm
         Catch
             ' Any failure, such as a missing, truncated or unreadable file, starts a new game and
             ' then saves it, which can replace save.sav.
+            If Not fs Is Nothing Then fs.Close()
             NewGame()
             NewMap(False)
             Me.SaveGame()
@@ -118,10 +120,11 @@ Partial Public Class MainForm
     Public Sub SaveGame()
         ' While unregistered, nothing is written and no message is shown.
         If Con.Registred = False Then Exit Sub
+        Dim fs As FileStream = Nothing
         Try
             Dim curdir As String = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetModules()(0).FullyQualifiedName)
             ' FileMode.Create truncates any existing save before writing.
-            Dim fs As New FileStream(curdir + "\save.sav", FileMode.Create, FileAccess.Write)
+            fs = New FileStream(curdir + "\save.sav", FileMode.Create, FileAccess.Write)
             Dim w As New BinaryWriter(fs)
             w.Write(Con.RandValue)
             w.Write(Con.WorldX)
@@ -151,7 +154,7 @@ Partial Public Class MainForm
                     w.Write(Con.myHero.Objects(i).Number)
                 Else : w.Write(-100)
                 End If
-                w.Write(Con.myHero.Objects(i).UseCount)
+                If Con.myHero.Objects(i) Is Nothing Then w.Write(-100) Else w.Write(Con.myHero.Objects(i).UseCount)
                 ' Items are matched by reference with Is, so the code marks the very object held
                 ' in that slot.
                 If Con.myHero.Objects(i) Is Con.ActiveFire Then w.Write(1) Else If Con.myHero.Objects(i) Is Con.ActiveShield Then w.Write(2) Else If Con.myHero.Objects(i) Is Con.ActiveMagic Then w.Write(3) Else w.Write(0)
@@ -179,6 +182,7 @@ Partial Public Class MainForm
 
             Me.Message(Strings.DidSave)
         Catch
+            If Not fs Is Nothing Then fs.Close()
             MessageBox.Show("Save error!", Con.AppName)
         End Try
     End Sub
@@ -407,7 +411,7 @@ Partial Public Class MainForm
         ' The previous tile is X - 1, so the area starts one tile further left.
         If AtScreen(CurChar.X, CurChar.Y) And (Con.MapVisible(CurChar.X - 1, CurChar.Y) Or Con.MapVisible(CurChar.X, CurChar.Y)) Then
             If CurChar.IsAttack And CurChar.Radius > 1 Then
-                Dim r As New Rectangle((Con.MapX * Con.UnitSize) + (CurChar.X - 1 - CurChar.Radius) * Con.UnitSize, (Con.MapY * Con.UnitSize) + (CurChar.Y - CurChar.Radius) * Con.UnitSize, Con.UnitSize * (CurChar.Radius * 2 + 1), Con.UnitSize * (CurChar.Radius * 2 + 1))
+                Dim r As New Rectangle((Con.MapX * Con.UnitSize) + (CurChar.X - 1 - CurChar.Radius) * Con.UnitSize, (Con.MapY * Con.UnitSize) + (CurChar.Y - CurChar.Radius) * Con.UnitSize, Con.UnitSize * (CurChar.Radius * 2 + 1 + 1), Con.UnitSize * (CurChar.Radius * 2 + 1))
                 Me.MyInvalidate(r)
             Else
                 Dim r As New Rectangle((Con.MapX * Con.UnitSize) + (CurChar.X - 1) * Con.UnitSize, (Con.MapY * Con.UnitSize) + CurChar.Y * Con.UnitSize, Con.UnitSize * 2, Con.UnitSize)
@@ -433,7 +437,7 @@ Partial Public Class MainForm
         ' The previous tile is Y - 1, so the area starts one row higher.
         If AtScreen(CurChar.X, CurChar.Y) And (Con.MapVisible(CurChar.X, CurChar.Y - 1) Or Con.MapVisible(CurChar.X, CurChar.Y)) Then
             If CurChar.IsAttack And CurChar.Radius > 1 Then
-                Dim r As New Rectangle((Con.MapX * Con.UnitSize) + (CurChar.X - CurChar.Radius) * Con.UnitSize, (Con.MapY * Con.UnitSize) + (CurChar.Y - 1 - CurChar.Radius) * Con.UnitSize, Con.UnitSize * (CurChar.Radius * 2 + 1), Con.UnitSize * (CurChar.Radius * 2 + 1))
+                Dim r As New Rectangle((Con.MapX * Con.UnitSize) + (CurChar.X - CurChar.Radius) * Con.UnitSize, (Con.MapY * Con.UnitSize) + (CurChar.Y - 1 - CurChar.Radius) * Con.UnitSize, Con.UnitSize * (CurChar.Radius * 2 + 1), Con.UnitSize * (CurChar.Radius * 2 + 1 + 1))
                 Me.MyInvalidate(r)
             Else
                 Dim r As New Rectangle((Con.MapX * Con.UnitSize) + CurChar.X * Con.UnitSize, (Con.MapY * Con.UnitSize) + (CurChar.Y - 1) * Con.UnitSize, Con.UnitSize, Con.UnitSize * 2)

@@ -189,10 +189,10 @@ Partial Public Class MainForm
         Character.IsMoving = False
         Character.Agression = 0
         Character.IsAttack = False
-        ' Called while Radius and Power still hold their old values; they are zeroed just after.
+        ' Called while Radius and Power still hold their old values; Radius is zeroed just after,
+        ' Power once the drop below has been scaled by it.
         FireInvalidate(Character)
         Character.Radius = 0
-        Character.Power = 0
         Character.Streight = 0
         Character.Enemy = False
 
@@ -219,6 +219,7 @@ Partial Public Class MainForm
                 Con.Map(Character.X, Character.Y) = Character.UnderObject
             End If
         End If
+        Character.Power = 0
 
 
     End Sub

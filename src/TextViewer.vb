@@ -128,8 +128,8 @@ Public Class TextViewer
 
             ' One line is kept spare: 300 / 14 - 1 = 20.4, stored as 20.
             StringOnPage = Me.Height / StringHeight - 1
-            ' Rounds up: 41/20 + 0.5 = 2.55 gives 3, 40/20 + 0.5 = 2.5 gives 2.
-            Pages = StringList.Count / StringOnPage + 0.5
+            ' Rounds up: 41/20 gives 3, 40/20 gives 2.
+            Pages = Math.Ceiling(StringList.Count / StringOnPage)
 
             If Pages <= 1 Then
                 CurrentPageNum = 1

@@ -22,13 +22,13 @@ Public MustInherit Class Unit
             Return myX
         End Get
         Set(ByVal Value As Integer)
-            If Value = MainForm.Con.Map.GetLength(0) - 1 Then
+            If Value >= MainForm.Con.Map.GetLength(0) - 1 Then
                 myX = MainForm.Con.Map.GetLength(0) - 1
             Else
                 myX = Value
             End If
             If Value < 0 Then
-                Value = 0
+                myX = 0
             End If
         End Set
     End Property
@@ -37,13 +37,13 @@ Public MustInherit Class Unit
             Return myY
         End Get
         Set(ByVal Value As Integer)
-            If Value = MainForm.Con.Map.GetLength(0) - 1 Then
+            If Value >= MainForm.Con.Map.GetLength(0) - 1 Then
                 myY = MainForm.Con.Map.GetLength(0) - 1
             Else
                 myY = Value
             End If
             If Value < 0 Then
-                Value = 0
+                myY = 0
             End If
         End Set
     End Property

@@ -45,6 +45,18 @@ Public Class FightTests
                 Assert.Equal({0.2, 96.0}, {Hero.Experience, Hero.Streight})
                 Main.Attack()
                 Assert.Equal(0.2, Hero.Experience)
+                Hero.Experience = 1
+                Dim Drop As Objects = Nothing
+                For I As Integer = 1 To 100
+                    Dim Wolf As Enemy1 = Beside(0, 1, New Enemy1)
+                    Wolf.LifeEnergy = 1
+                    Wolf.Power = 9
+                    Con.Selected = Wolf
+                    Main.Attack()
+                    Drop = TryCast(Con.Map(10, 11), Objects)
+                    If Drop IsNot Nothing Then Exit For
+                Next
+                Assert.True(Drop.Money > 25 Or Drop.MagicEnergy > 100)
             End Sub)
     End Sub
 

@@ -40,6 +40,10 @@ Public Class InventoryTests
         Assert.Same(Hero.Objects(3), Con.ActiveFire)
         Choose(5)
         Assert.Equal(3, Con.NumSelectedObject)
+        Carry(New Gold)
+        Choose(1)
+        Assert.Same(Hero.Objects(1), Con.SelectedObject)
+        Assert.IsType(Of Ammo2)(Con.ActiveFire)
     End Sub
 
     <Fact>

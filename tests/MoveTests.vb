@@ -62,6 +62,14 @@ Public Class MoveTests
                                                Main.HeroRight()
                                                Main.HeroLeft()
                                                Assert.Equal({10, 10}, {Hero.X, Hero.Y})
+                                               Assert.False(Hero.SetPosition(-1, 10))
+                                               Assert.False(Hero.SetPosition(10, Con.Map.GetLength(0)))
+                                               Dim Wolf As New Enemy1
+                                               Wolf.X = -1
+                                               Wolf.Y = -1
+                                               Assert.Equal({0, 0}, {Wolf.X, Wolf.Y})
+                                               Wolf.X = Con.Map.GetLength(0) + 5
+                                               Assert.Equal(Con.Map.GetUpperBound(0), Wolf.X)
                                                Hero.Streight = 25
                                                Heavy = Beside(0, 1, New Ammo3)
                                                Main.HeroDown()

@@ -21,6 +21,15 @@ Public Class SaveTests
             End Sub)
         Assert.True(IO.File.Exists(SaveFile))
         Assert.Contains(Strings.DidSave, Con.History)
+        Dim Dialogs As List(Of Form) = Run(Sub()
+                                               Hero.Objects = {Hero.Objects(0), Nothing}
+                                               LeaveRight()
+                                               Con.WorldX = 9
+                                               Main.LoadGame()
+                                           End Sub)
+        Assert.Empty(Dialogs)
+        Assert.Equal({3, 2}, {Con.WorldX, Hero.Objects.Length})
+        Assert.Null(Hero.Objects(1))
     End Sub
 
     <Fact>
