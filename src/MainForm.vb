@@ -271,169 +271,86 @@ Partial Public Class MainForm
         ' Manifest resource names are the root namespace plus the file name. A renamed or missing
         ' bitmap yields no stream, and New Bitmap then throws, which ends the load. Each stream is
         ' left open because GDI+ may read from it for the life of the bitmap.
-        Dim bm_pill As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pill.bmp"))
-        Im_pill = bm_pill
-        Dim bm_life As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.life.bmp"))
-        Im_life = bm_life
-        Dim bm_magic As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic.bmp"))
-        Im_magic = bm_magic
-        Dim bm_gold As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.gold.bmp"))
-        Im_gold = bm_gold
-        Dim bm_growth As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.growth.bmp"))
-        Im_growth = bm_growth
-        Dim bm_green As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.green.bmp"))
-        Im_green = bm_green
-        Dim bm_rock As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.rock.bmp"))
-        Im_rock = bm_rock
-        Dim bm_back1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back1.bmp"))
-        Im_Back1 = bm_back1
-        Dim bm_back3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back3.bmp"))
-        Im_Back3 = bm_back3
-        Dim bm_back4 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back4.bmp"))
-        Im_Back4 = bm_back4
-        Dim bm_back5 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back5.bmp"))
-        Im_Back5 = bm_back5
-        Dim bm_door As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.door.bmp"))
-        Im_door = bm_door
-        Dim bm_back2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back2.bmp"))
-        Im_Back2 = bm_back2
-        Dim bm_cust As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.cust.bmp"))
-        Im_Cust = bm_cust
-        Dim bm_wallv As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallv.bmp"))
-        Im_wallv = bm_wallv
-        Dim bm_wallg As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallg.bmp"))
-        Im_wallg = bm_wallg
-        Dim bm_wallc As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallc.bmp"))
-        Im_wallc = bm_wallc
-        Dim bm_heroright As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroright.bmp"))
-        Im_heroright = bm_heroright
-        Dim bm_heroleft As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroleft.bmp"))
-        Im_heroleft = bm_heroleft
-        Dim bm_heroup As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroup.bmp"))
-        Im_heroup = bm_heroup
-        Dim bm_herodown As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.herodown.bmp"))
-        Im_herodown = bm_herodown
-        Dim bm_dead As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dead.bmp"))
-        Im_dead = bm_dead
-        Dim bm_ammo1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo1.bmp"))
-        Im_ammo1 = bm_ammo1
-        Dim bm_ammo2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo2.bmp"))
-        Im_ammo2 = bm_ammo2
-        Dim bm_ammo3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo3.bmp"))
-        Im_ammo3 = bm_ammo3
-        Dim bm_shield1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shield1.bmp"))
-        Im_shield1 = bm_shield1
-        Dim bm_magic1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic1.bmp"))
-        Im_magic1 = bm_magic1
-        Dim bm_magic2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic2.bmp"))
-        Im_magic2 = bm_magic2
-        Dim bm_magic3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic3.bmp"))
-        Im_magic3 = bm_magic3
-        Dim bm_magic4 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic4.bmp"))
-        Im_magic4 = bm_magic4
-        Dim bm_bld1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.bld1.bmp"))
-        Im_bld1 = bm_bld1
-        Dim bm_hole1 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole1.bmp"))
-        Im_hole1 = bm_hole1
-        Dim bm_hole2 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole2.bmp"))
-        Im_hole2 = bm_hole2
-        Dim bm_hole3 As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole3.bmp"))
-        Im_hole3 = bm_hole3
-        Dim bm_quest As New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.quest.bmp"))
-        Im_quest = bm_quest
-        ' Reusing bim is harmless, because each New Bitmap creates a separate object and each Im_
-        ' field keeps its own.
-        Dim bim As Bitmap
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrc.bmp"))
-        Im_pyrc = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrcc.bmp"))
-        Im_pyrcc = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrgb.bmp"))
-        Im_pyrgb = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrb.bmp"))
-        Im_pyrrb = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrt.bmp"))
-        Im_pyrrt = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvl.bmp"))
-        Im_pyrvl = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvr.bmp"))
-        Im_pyrvr = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.inpyr.bmp"))
-        Im_inpyr = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfright.bmp"))
-        Im_wolfright = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfleft.bmp"))
-        Im_wolfleft = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfup.bmp"))
-        Im_wolfup = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfdown.bmp"))
-        Im_wolfdown = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratright.bmp"))
-        Im_ratright = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratleft.bmp"))
-        Im_ratleft = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratup.bmp"))
-        Im_ratup = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratdown.bmp"))
-        Im_ratdown = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanright.bmp"))
-        Im_turanright = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanleft.bmp"))
-        Im_turanleft = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanup.bmp"))
-        Im_turanup = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turandown.bmp"))
-        Im_turandown = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeright.bmp"))
-        Im_snakeright = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeleft.bmp"))
-        Im_snakeleft = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeup.bmp"))
-        Im_snakeup = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakedown.bmp"))
-        Im_snakedown = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magright.bmp"))
-        Im_magright = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magleft.bmp"))
-        Im_magleft = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magup.bmp"))
-        Im_magup = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magdown.bmp"))
-        Im_magdown = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.home.bmp"))
-        Im_home = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shop.bmp"))
-        Im_shop = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stop.bmp"))
-        Im_stop = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hidden.bmp"))
-        Im_hidden = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wall.bmp"))
-        Im_wall = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.teleport.bmp"))
-        Im_teleport = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall.bmp"))
-        Im_dwall = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall2.bmp"))
-        Im_dwall2 = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dstone.bmp"))
-        Im_dstone = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dtorch.bmp"))
-        Im_dtorch = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dring.bmp"))
-        Im_dring = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stair.bmp"))
-        Im_stair = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.water.bmp"))
-        Im_water = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dcheat.bmp"))
-        Im_dcheat = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pauk.bmp"))
-        Im_pauk = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire1.bmp"))
-        Im_fire1 = bim
-        bim = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire.bmp"))
-        Im_fire = bim
+        Im_pill = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pill.bmp"))
+        Im_life = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.life.bmp"))
+        Im_magic = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic.bmp"))
+        Im_gold = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.gold.bmp"))
+        Im_growth = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.growth.bmp"))
+        Im_green = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.green.bmp"))
+        Im_rock = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.rock.bmp"))
+        Im_Back1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back1.bmp"))
+        Im_Back3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back3.bmp"))
+        Im_Back4 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back4.bmp"))
+        Im_Back5 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back5.bmp"))
+        Im_door = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.door.bmp"))
+        Im_Back2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.back2.bmp"))
+        Im_Cust = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.cust.bmp"))
+        Im_wallv = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallv.bmp"))
+        Im_wallg = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallg.bmp"))
+        Im_wallc = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wallc.bmp"))
+        Im_heroright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroright.bmp"))
+        Im_heroleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroleft.bmp"))
+        Im_heroup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.heroup.bmp"))
+        Im_herodown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.herodown.bmp"))
+        Im_dead = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dead.bmp"))
+        Im_ammo1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo1.bmp"))
+        Im_ammo2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo2.bmp"))
+        Im_ammo3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ammo3.bmp"))
+        Im_shield1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shield1.bmp"))
+        Im_magic1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic1.bmp"))
+        Im_magic2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic2.bmp"))
+        Im_magic3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic3.bmp"))
+        Im_magic4 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magic4.bmp"))
+        Im_bld1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.bld1.bmp"))
+        Im_hole1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole1.bmp"))
+        Im_hole2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole2.bmp"))
+        Im_hole3 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hole3.bmp"))
+        Im_quest = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.quest.bmp"))
+        Im_pyrc = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrc.bmp"))
+        Im_pyrcc = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrcc.bmp"))
+        Im_pyrgb = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrgb.bmp"))
+        Im_pyrrb = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrb.bmp"))
+        Im_pyrrt = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrrt.bmp"))
+        Im_pyrvl = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvl.bmp"))
+        Im_pyrvr = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pyrvr.bmp"))
+        Im_inpyr = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.inpyr.bmp"))
+        Im_wolfright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfright.bmp"))
+        Im_wolfleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfleft.bmp"))
+        Im_wolfup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfup.bmp"))
+        Im_wolfdown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wolfdown.bmp"))
+        Im_ratright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratright.bmp"))
+        Im_ratleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratleft.bmp"))
+        Im_ratup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratup.bmp"))
+        Im_ratdown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.ratdown.bmp"))
+        Im_turanright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanright.bmp"))
+        Im_turanleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanleft.bmp"))
+        Im_turanup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turanup.bmp"))
+        Im_turandown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.turandown.bmp"))
+        Im_snakeright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeright.bmp"))
+        Im_snakeleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeleft.bmp"))
+        Im_snakeup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakeup.bmp"))
+        Im_snakedown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.snakedown.bmp"))
+        Im_magright = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magright.bmp"))
+        Im_magleft = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magleft.bmp"))
+        Im_magup = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magup.bmp"))
+        Im_magdown = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.magdown.bmp"))
+        Im_home = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.home.bmp"))
+        Im_shop = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.shop.bmp"))
+        Im_stop = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stop.bmp"))
+        Im_hidden = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.hidden.bmp"))
+        Im_wall = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.wall.bmp"))
+        Im_teleport = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.teleport.bmp"))
+        Im_dwall = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall.bmp"))
+        Im_dwall2 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dwall2.bmp"))
+        Im_dstone = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dstone.bmp"))
+        Im_dtorch = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dtorch.bmp"))
+        Im_dring = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dring.bmp"))
+        Im_stair = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.stair.bmp"))
+        Im_water = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.water.bmp"))
+        Im_dcheat = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.dcheat.bmp"))
+        Im_pauk = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.pauk.bmp"))
+        Im_fire1 = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire1.bmp"))
+        Im_fire = New Bitmap(System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceStream("Attribute.fire.bmp"))
         ' Con.ShowMap alone decides whether PictureBox2 is shown.
         If Con.ShowMap Then
             PictureBox2.Visible = True
