@@ -123,7 +123,6 @@ Partial Public Class MainForm
                     End If
                 Next
             Next
-            Dim Quad1 As New SolidBrush(Color.LightGray) ' серая кисть
             ' Viewport frame: the top-left is the negated scroll offset, and the size is EndX+1 by
             ' EndY+1 tiles scaled to the minimap.
             xx = -1 * Con.MapX * ZX
@@ -138,18 +137,12 @@ Partial Public Class MainForm
     Private Sub PictureBox2_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseMove
         ' Dragging scrolls only while a mouse button is held; a plain hover does nothing.
         If e.Button = MouseButtons.Left Or e.Button = MouseButtons.Right Then
-            Dim x, y As Integer
-            x = e.X
-            y = e.Y
-            SubScreenMove(x, y)
+            SubScreenMove(e.X, e.Y)
         End If
     End Sub
 
     Private Sub PictureBox2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox2.MouseUp
-        Dim x, y As Integer
-        x = e.X
-        y = e.Y
-        SubScreenMove(x, y)
+        SubScreenMove(e.X, e.Y)
     End Sub
 
     Sub SubScreenMove(ByVal ClickX As Integer, ByVal ClickY As Integer)
@@ -498,12 +491,10 @@ Partial Public Class MainForm
             ' target (7,8) gives 3.
             Dim ZR As Integer = Math.Max(ZRW, ZRH)
             If ZR <= Con.ActiveFire.Radius Then
-                Dim ChM As New Characters
-                ChM = Con.Selected
                 Dim rect As Rectangle
                 Dim rect2 As Rectangle
                 Dim ch As Characters
-                ch = ChM
+                ch = Con.Selected
                 ch.LifeEnergy -= Con.ActiveFire.Power
                 ' Screen pixel is (MapX + tile) * UnitSize, because MapX holds the negative scroll
                 ' offset. With MapX -10, tile 12 and UnitSize 32, x is 64.
@@ -524,7 +515,7 @@ Partial Public Class MainForm
         Dim ch As Characters
 
         PictureBox2.Invalidate()
-        Dim o As New Blds()
+        Dim o As Blds
         Dim rectb As Rectangle
         If Not Con.MoveObjects Is Nothing Then
             If Con.MoveObjects.GetLength(0) > 0 Then

@@ -453,10 +453,9 @@ Partial Public Class MainForm
         PicBoxBackImage()
 
         Dim XS, XE, YS, YE As Integer
-        Dim Radius, ff As Integer
+        Dim ff As Integer
 
         ''''''''''''''''''''''''''''''''''''''
-        Dim X, Y, NewX As Integer
 
         Dim Slang As Integer = 7 'длинна прохода
         Dim DefaultWall As Integer = 10

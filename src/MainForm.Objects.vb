@@ -90,52 +90,40 @@ Partial Public Class MainForm
             GetObjByNum = Nothing
         End If
         If Num = 0 Then
-            Dim Gold1 As New Gold
-            GetObjByNum = Gold1
+            GetObjByNum = New Gold
         End If
         If Num = 1 Then
-            Dim Life1 As New Life
-            GetObjByNum = Life1
+            GetObjByNum = New Life
         End If
         If Num = 2 Then
-            Dim Pill1 As New Pill
-            GetObjByNum = Pill1
+            GetObjByNum = New Pill
         End If
         If Num = 3 Then
-            Dim Magic1 As New Magic
-            GetObjByNum = Magic1
+            GetObjByNum = New Magic
         End If
         If Num = 4 Then
-            Dim Ammo1 As New Ammo1
-            GetObjByNum = Ammo1
+            GetObjByNum = New Ammo1
         End If
         If Num = 5 Then
-            Dim Ammo2 As New Ammo2
-            GetObjByNum = Ammo2
+            GetObjByNum = New Ammo2
         End If
         If Num = 6 Then
-            Dim Ammo3 As New Ammo3
-            GetObjByNum = Ammo3
+            GetObjByNum = New Ammo3
         End If
         If Num = 7 Then
-            Dim Shield11 As New Shield1
-            GetObjByNum = Shield11
+            GetObjByNum = New Shield1
         End If
         If Num = 8 Then
-            Dim Magic11 As New Magic1
-            GetObjByNum = Magic11
+            GetObjByNum = New Magic1
         End If
         If Num = 9 Then
-            Dim Magic21 As New Magic2
-            GetObjByNum = Magic21
+            GetObjByNum = New Magic2
         End If
         If Num = 10 Then
-            Dim Magic31 As New Magic3
-            GetObjByNum = Magic31
+            GetObjByNum = New Magic3
         End If
         If Num = 11 Then
-            Dim Magic41 As New Magic4
-            GetObjByNum = Magic41
+            GetObjByNum = New Magic4
         End If
     End Function
     'Add new characters to map

@@ -454,8 +454,6 @@ Partial Public Class MainForm
         Dim IPY As Inpyr
         Dim px, py As Integer
         Dim ph As Integer
-        Dim tpx, tpy As Integer
-        Dim tpw, tph As Integer
         Dim pw As Integer = 7
 
         ph = pw
@@ -464,12 +462,6 @@ Partial Public Class MainForm
         ' also sized from dimension 0, so this assumes the map is at least as tall as it is wide.
         px = 5 + Con.myRnd.Next(Con.Map.GetLength(0) - pw - 9)
         py = 5 + Con.myRnd.Next(Con.Map.GetLength(0) - ph - 9)
-        tpx = px
-        tpy = py
-        tpw = pw
-        tph = ph
-        Num = Math.Min(pw, ph)
-        Num -= Num - 2
 
         Dim pc As New pyrc
         Dim pcc As New pyrcc
@@ -561,7 +553,7 @@ Partial Public Class MainForm
 
             ' The quest item goes at (px + pw, py + 3). That is the inner Inpyr ring, directly
             ' inside the wall opening at the middle row.
-            Con.Map(tpx + tpw, tpy + tph / 2 - 0.5) = Con.Quests(Con.NumActiveQuest)
+            Con.Map(px + pw, py + ph / 2 - 0.5) = Con.Quests(Con.NumActiveQuest)
             ' When the item is taken, the cell shows Inpyr floor and not the default background.
             Con.Quests(Con.NumActiveQuest).UnderObject = IPY
         End If
@@ -574,11 +566,9 @@ Partial Public Class MainForm
         Dim g As Graphics = Nothing
         Dim X, Y As Integer
         Dim r As Rectangle
-        ' mMaxheigth holds the working area width. The bitmap matches the primary screen working
-        ' area, not the picture box.
-        Dim mMaxheigth As Int32 = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width
+        ' The bitmap matches the primary screen working area, not the picture box.
         r = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea
-        bmp = New Bitmap(mMaxheigth, r.Height)
+        bmp = New Bitmap(r.Width, r.Height)
 
         g = Graphics.FromImage(bmp)
         ' The loops run To the bitmap edge inclusive, so a last partial tile is drawn and clipped.
@@ -586,8 +576,7 @@ Partial Public Class MainForm
         For Y = 0 To bmp.Height Step Con.UnitSize
             For X = 0 To bmp.Width Step Con.UnitSize
                 r = New Rectangle(X, Y, Con.UnitSize, Con.UnitSize)
-                Dim rA As Rectangle = r
-                g.DrawImage(GetImageByObject(Con.DefaultBackObject), rA, 0, 0, k, k, GraphicsUnit.Pixel, Con.m_mattr)
+                g.DrawImage(GetImageByObject(Con.DefaultBackObject), r, 0, 0, k, k, GraphicsUnit.Pixel, Con.m_mattr)
             Next
         Next
         g.Dispose()
