@@ -87,10 +87,10 @@ Public Class Characters : Inherits Unit
                 ' The hero loses Power + ActiveShield.Power, and only when that sum is positive;
                 ' Power 10 with shield power -4 costs 6 life.
                 If Power > 0 - Con.ActiveShield.Power Then
-                    CType(Con.myHero, Characters).LifeEnergy = CType(Con.myHero, Characters).LifeEnergy - Power + (0 - Con.ActiveShield.Power)
+                    Con.myHero.LifeEnergy = Con.myHero.LifeEnergy - Power + (0 - Con.ActiveShield.Power)
                 End If
             Else
-                CType(Con.myHero, Characters).LifeEnergy = CType(Con.myHero, Characters).LifeEnergy - Power
+                Con.myHero.LifeEnergy = Con.myHero.LifeEnergy - Power
             End If
             IsAttack = True
         Else
@@ -114,8 +114,8 @@ Public Class Characters : Inherits Unit
     ''' changed.
     ''' </summary>
     Public Function SetPositionC(ByVal SetX As Integer, ByVal SetY As Integer) As Boolean
-        If TypeOf Con.Map.GetValue(SetX, SetY) Is Unit Then
-            If CType(Con.Map.GetValue(SetX, SetY), Unit).InMove And SetX > 0 And SetY > 0 And SetX < Con.Map.GetUpperBound(0) And SetY < Con.Map.GetUpperBound(0) Then
+        If TypeOf Con.Map(SetX, SetY) Is Unit Then
+            If Con.Map(SetX, SetY).InMove And SetX > 0 And SetY > 0 And SetX < Con.Map.GetUpperBound(0) And SetY < Con.Map.GetUpperBound(0) Then
                 X = SetX
                 Y = SetY
                 Return True
@@ -139,10 +139,10 @@ Public Class Characters : Inherits Unit
             Rotate = RotateC.Right
             Con.Map(X - 1, Y) = UnderObject
             UnderObject = Con.Map(X, Y)
-            If CType(UnderObject, Unit).LifeEnergy < 0 Then
-                LifeEnergy = LifeEnergy + CType(UnderObject, Unit).LifeEnergy
+            If UnderObject.LifeEnergy < 0 Then
+                LifeEnergy = LifeEnergy + UnderObject.LifeEnergy
             End If
-            Con.Map.SetValue(Me, X, Y)
+            Con.Map(X, Y) = Me
             IsMoving = False
             Return True
         End If
@@ -156,10 +156,10 @@ Public Class Characters : Inherits Unit
             Rotate = RotateC.Up
             Con.Map(X, Y + 1) = UnderObject
             UnderObject = Con.Map(X, Y)
-            If CType(UnderObject, Unit).LifeEnergy < 0 Then
-                LifeEnergy = LifeEnergy + CType(UnderObject, Unit).LifeEnergy
+            If UnderObject.LifeEnergy < 0 Then
+                LifeEnergy = LifeEnergy + UnderObject.LifeEnergy
             End If
-            Con.Map.SetValue(Me, X, Y)
+            Con.Map(X, Y) = Me
             IsMoving = False
             Return True
         End If
@@ -173,10 +173,10 @@ Public Class Characters : Inherits Unit
             Rotate = RotateC.Left
             Con.Map(X + 1, Y) = UnderObject
             UnderObject = Con.Map(X, Y)
-            If CType(UnderObject, Unit).LifeEnergy < 0 Then
-                LifeEnergy = LifeEnergy + CType(UnderObject, Unit).LifeEnergy
+            If UnderObject.LifeEnergy < 0 Then
+                LifeEnergy = LifeEnergy + UnderObject.LifeEnergy
             End If
-            Con.Map.SetValue(Me, X, Y)
+            Con.Map(X, Y) = Me
             IsMoving = False
             Return True
         End If
@@ -190,10 +190,10 @@ Public Class Characters : Inherits Unit
             Rotate = RotateC.Down
             Con.Map(X, Y - 1) = UnderObject
             UnderObject = Con.Map(X, Y)
-            If CType(UnderObject, Unit).LifeEnergy < 0 Then
-                LifeEnergy = LifeEnergy + CType(UnderObject, Unit).LifeEnergy
+            If UnderObject.LifeEnergy < 0 Then
+                LifeEnergy = LifeEnergy + UnderObject.LifeEnergy
             End If
-            Con.Map.SetValue(Me, X, Y)
+            Con.Map(X, Y) = Me
             IsMoving = False
             Return True
         End If

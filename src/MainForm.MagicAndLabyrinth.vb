@@ -207,12 +207,12 @@ Partial Public Class MainForm
                 If Rnd() <= 0.5 Then
                     NewObject = New Gold
                     NewObject.UnderObject = Character.UnderObject
-                    CType(NewObject, Gold).Money = CType(NewObject, Gold).Money + CType(NewObject, Gold).Money * Con.myHero.Experience * Character.Power
+                    NewObject.Money = NewObject.Money + NewObject.Money * Con.myHero.Experience * Character.Power
                     Con.Map(Character.X, Character.Y) = NewObject
                 Else
                     NewObject = New Magic
                     NewObject.UnderObject = Character.UnderObject
-                    CType(NewObject, Magic).MagicEnergy = CType(NewObject, Magic).MagicEnergy + CType(NewObject, Magic).MagicEnergy * Con.myHero.Experience * Character.Power
+                    NewObject.MagicEnergy = NewObject.MagicEnergy + NewObject.MagicEnergy * Con.myHero.Experience * Character.Power
                     Con.Map(Character.X, Character.Y) = NewObject
                 End If
             Else
@@ -298,7 +298,7 @@ Partial Public Class MainForm
                 Con.ShowMap = False
                 If TypeOf Con.ActiveMagic Is Magic1 Then
                     'стена
-                    CType(NewObject, Wall).UnderObject = Con.DefaultBackObject
+                    NewObject.UnderObject = Con.DefaultBackObject
                     If Con.myHero.Rotate = Characters.RotateC.Right Then
                         X = Con.myHero.X + 1
                         Y = Con.myHero.Y

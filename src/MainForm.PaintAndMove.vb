@@ -235,9 +235,9 @@ Partial Public Class MainForm
                     Dim lb_wback As New SolidBrush(Color.Black)
                     lb_str = Con.ActiveMagic.UseCount
                     ' A UseCount of -100 hides the counter.
-                    If CDbl(lb_str) <> -100 Then
-                        e.Graphics.DrawString(lb_str, lb_font, lb_wback, CSng(Me.myMainForm.PictureBox1.Right - Me.PictureBox1.Left - 68), CSng(11))
-                        e.Graphics.DrawString(lb_str, lb_font, lb_wfre, CSng(Me.myMainForm.PictureBox1.Right - Me.PictureBox1.Left - 68 + 1), CSng(10))
+                    If Con.ActiveMagic.UseCount <> -100 Then
+                        e.Graphics.DrawString(lb_str, lb_font, lb_wback, PictureBox1.Right - PictureBox1.Left - 68, 11)
+                        e.Graphics.DrawString(lb_str, lb_font, lb_wfre, PictureBox1.Right - PictureBox1.Left - 68 + 1, 10)
                     End If
                 End If
             End If

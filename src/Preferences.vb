@@ -17,7 +17,7 @@ Partial Public Class Preferences
         Me.Top = MainForm.myMainForm.Top + (MainForm.myMainForm.Height - Me.Height) / 2
         ' UnitSize must lie in 16 to 128, or setting Value throws ArgumentOutOfRangeException; the
         ' step of 8 applies only to the arrows.
-        NumericUpDown2.Value = CType(MainForm.Con.UnitSize, Decimal)
+        NumericUpDown2.Value = MainForm.Con.UnitSize
         If MainForm.Con.ShowMap Then CheckBox1.Checked = True Else CheckBox1.Checked = False
         If MainForm.Con.SoundOn = True Then CheckBox2.Checked = True
         If MainForm.Con.SoundOn = False Then CheckBox2.Checked = False

@@ -49,7 +49,7 @@ Public Class Quests
 
     Public Sub ShowLabel()
         ' Shows the page as "current/total", for example "2/5".
-        Label2.Text = CInt(TextViewer1.CurrentPageNum) & "/" & CInt(TextViewer1.Pages)
+        Label2.Text = TextViewer1.CurrentPageNum & "/" & TextViewer1.Pages
     End Sub
 
     Private Sub Quests_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
