@@ -36,7 +36,7 @@ Public Class About
         If First Then
             Vis()
         Else
-            If Not First And (e.KeyCode = 27) Then Me.Close()
+            If Not First And (e.KeyCode = Keys.Escape) Then Me.Close()
         End If
     End Sub
 
@@ -96,11 +96,11 @@ Public Class About
     ''' Every key is ignored while the splash shows.
     ''' </summary>
     Private Sub About_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        If Not First And ((e.KeyCode = 39) Or (e.KeyCode = 40) Or (e.KeyCode = 34) Or (e.KeyCode = 32) Or (e.KeyCode = 13)) Then
+        If Not First And ((e.KeyCode = Keys.Right) Or (e.KeyCode = Keys.Down) Or (e.KeyCode = Keys.PageDown) Or (e.KeyCode = Keys.Space) Or (e.KeyCode = Keys.Enter)) Then
             TextViewer1.NextPage()
             ShowLabel()
         End If
-        If Not First And ((e.KeyCode = 37) Or (e.KeyCode = 38) Or (e.KeyCode = 33)) Then
+        If Not First And ((e.KeyCode = Keys.Left) Or (e.KeyCode = Keys.Up) Or (e.KeyCode = Keys.PageUp)) Then
             TextViewer1.PrevPage()
             ShowLabel()
         End If

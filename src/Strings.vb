@@ -75,8 +75,8 @@ Public Class Strings
 
 
     ''' <summary>
-    ''' Chr(13) &amp; Chr(10) is a CR LF pair that puts the second part on its own line.
+    ''' vbCrLf puts the second part on its own line.
     ''' </summary>
-    Public Shared About As String = "(С) 2003 Петров П.П." & Chr(13) & Chr(10) & "http://author.example/attribute/"
+    Public Shared About As String = "(С) 2003 Петров П.П." & vbCrLf & "http://author.example/attribute/"
 
 End Class

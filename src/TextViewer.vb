@@ -96,7 +96,7 @@ Public Class TextViewer
         CurrentPageNum = 1
 
         TextString = Text
-        TextString = Replace(TextString, Chr(9), "***")
+        TextString = Replace(TextString, vbTab, "***")
 
         ' Two characters or fewer leave Pages and CurrentPageNum at 0, so nothing is drawn.
         If Len(TextString) > 2 Then
