@@ -341,7 +341,7 @@ Partial Public Class MainForm
                 ' Page scroll: once the hero steps past the last visible column, the view jumps by
                 ' EndX - 1 tiles. With EndX 15 and MapX 0, reaching X 15 sets MapX to -14, so the
                 ' hero shows in screen column 1.
-                Con.MapX = Con.MapX - +Con.EndX + 1
+                Con.MapX = Con.MapX - Con.EndX + 1
                 EndCount()
             End If
             ' The entered tile becomes what the hero stands on. Its energy values, and any
@@ -410,7 +410,7 @@ Partial Public Class MainForm
             If Con.myHero.X < m + 1 And Con.myHero.X > 0 Then
                 ' The first visible column is -MapX. With MapX -14, stepping onto column 14 sets
                 ' MapX to 0, and the hero shows in screen column 14.
-                Con.MapX = Con.MapX + +Con.EndX - 1
+                Con.MapX = Con.MapX + Con.EndX - 1
                 EndCount()
             End If
             Con.myHero.UnderObject = obj
@@ -477,7 +477,7 @@ Partial Public Class MainForm
             Dim m As Integer = (0 - Con.MapY)
             If Con.myHero.Y < m + 1 And Con.myHero.Y > 0 Then
                 ' Same page jump as HeroLeft, on rows.
-                Con.MapY = Con.MapY + +Con.EndY - 1
+                Con.MapY = Con.MapY + Con.EndY - 1
                 EndCount()
             End If
             Con.myHero.UnderObject = obj
@@ -539,7 +539,7 @@ Partial Public Class MainForm
             Dim m As Integer = (0 - Con.MapY) + Con.EndY
             If Con.myHero.Y > m - 1 And Con.myHero.Y < Con.Map.GetUpperBound(0) Then
                 ' Same page jump as HeroRight, on rows.
-                Con.MapY = Con.MapY - +Con.EndY + 1
+                Con.MapY = Con.MapY - Con.EndY + 1
                 EndCount()
             End If
             Con.myHero.UnderObject = obj
