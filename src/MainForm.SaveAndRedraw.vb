@@ -333,22 +333,21 @@ Partial Public Class MainForm
 
         PictureBox2.Left = PictureBox1.Right - PictureBox2.Width
         ' Six 16-px buttons fill the 96 px at the bottom-right of the playfield. Example: Right =
-        ' 700 gives Left values 604, 620 and so on up to 684. ky holds the left edge and kx the
-        ' top edge.
-        Dim ky As Integer = PictureBox1.Right - 96
-        Dim kx As Integer = PictureBox1.Bottom - 16
-        PictureBox3.Left = ky + 0
-        PictureBox3.Top = kx
-        PictureBox4.Left = ky + 16
-        PictureBox4.Top = kx
-        PictureBox5.Left = ky + 32
-        PictureBox5.Top = kx
-        PictureBox6.Left = ky + 48
-        PictureBox6.Top = kx
-        PictureBox7.Left = ky + 64
-        PictureBox7.Top = kx
-        PictureBox8.Left = ky + 80
-        PictureBox8.Top = kx
+        ' 700 gives Left values 604, 620 and so on up to 684.
+        Dim kx As Integer = PictureBox1.Right - 96
+        Dim ky As Integer = PictureBox1.Bottom - 16
+        PictureBox3.Left = kx + 0
+        PictureBox3.Top = ky
+        PictureBox4.Left = kx + 16
+        PictureBox4.Top = ky
+        PictureBox5.Left = kx + 32
+        PictureBox5.Top = ky
+        PictureBox6.Left = kx + 48
+        PictureBox6.Top = ky
+        PictureBox7.Left = kx + 64
+        PictureBox7.Top = ky
+        PictureBox8.Left = kx + 80
+        PictureBox8.Top = ky
     End Sub
 
     Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
