@@ -560,13 +560,13 @@ Partial Public Class MainForm
                             ' or have Agression above 0.6.
                             If ch.Vision >= ZR And ch.Enemy = True And ZR > ch.Radius _
                             And (vss > ch.MaxLifeEnergy Or ch.Agression > 0.6) Then
-                                Volna(ch)
+                                MoveToHero(ch)
                             Else
                                 ' Strong and already within its Radius: the character stays put
                                 ' this tick.
                                 If ZR <= ch.Radius And vss > ch.MaxLifeEnergy Then
                                 ElseIf vss <= ch.MaxLifeEnergy And ZR < Con.myHero.Radius + 3 Then 'от обратно
-                                    UnVolna(ch)
+                                    MoveFromHero(ch)
                                 Else
                                     RndMove(ch)
                                 End If
@@ -585,7 +585,7 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Sub Volna(ByVal CurChar As Characters)
+    Sub MoveToHero(ByVal CurChar As Characters)
         Dim zrw, zrh
         zrw = Math.Abs(Con.myHero.X - CurChar.X)
         zrh = Math.Abs(Con.myHero.Y - CurChar.Y)
@@ -619,11 +619,11 @@ Partial Public Class MainForm
         End If
     End Sub
 
-    Sub UnVolna(ByVal CurChar As Characters)
+    Sub MoveFromHero(ByVal CurChar As Characters)
         Dim zrw, zrh
         zrw = Math.Abs(Con.myHero.X - CurChar.X)
         zrh = Math.Abs(Con.myHero.Y - CurChar.Y)
-        ' Mirror of Volna: step one tile away from the hero along the larger gap.
+        ' Mirror of MoveToHero: step one tile away from the hero along the larger gap.
         If CurChar.Y > Con.myHero.Y And zrh >= zrw Then
             If CurChar.MoveDown() Then
                 CharMoveDownInvalidate(CurChar)
