@@ -257,7 +257,7 @@ Partial Public Class MainForm
     ''' then the registration prompt. Sprites must be loaded before the game state that uses them is
     ''' set up.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Con.WinCE is set on both branches, so it never keeps an earlier value.
         If isWinCE() Then
             Con.WinCE = True
