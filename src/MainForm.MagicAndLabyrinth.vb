@@ -442,7 +442,7 @@ Partial Public Class MainForm
     Sub FillLab()
         Con.DefaultBackObject = New Dstone
         Dim i, g As Integer
-        Dim ObjectTemp As New Stair
+        Dim OTStair As New Stair
         Dim OTStone As Dstone
         Dim OTWall As New Dwall
         Dim OTWall2 As New Dwall2
@@ -457,10 +457,10 @@ Partial Public Class MainForm
 
         ''''''''''''''''''''''''''''''''''''''
 
-        Dim Slang As Integer = 7 'длинна прохода
-        Dim DefaultWall As Integer = 10
+        Dim PassLength As Integer = 7 'длинна прохода
+        Dim DefaultRing As Integer = 10
         Dim DefaultTorch As Integer = 10
-        Dim DefaultCheck As Integer = 150
+        Dim DefaultCheat As Integer = 150
         ' Every cell starts as the same Dwall instance; later tests go by type and InMove, never
         ' by identity.
         For fff = 0 To Con.Map.GetUpperBound(0)
@@ -477,7 +477,7 @@ Partial Public Class MainForm
             g = 1 + Con.myRnd.Next(4)
             If g = 1 Then
                 'в лево,раз в лево то X начальный + число
-                i = 1 + Con.myRnd.Next(Slang)
+                i = 1 + Con.myRnd.Next(PassLength)
                 XE = XS + i
                 If XE > Con.Map.GetUpperBound(0) Then XE = Con.Map.GetUpperBound(0)
                 For CY = YE To YE
@@ -485,7 +485,7 @@ Partial Public Class MainForm
                         ' Corridor cells on the map border become stairs; inner cells become
                         ' stone. The starting cell at X = 0 is therefore always a stair.
                         If CX = 0 Or CX = Con.Map.GetUpperBound(0) Or CY = 0 Or CY = Con.Map.GetUpperBound(0) Then
-                            Con.Map(CX, CY) = ObjectTemp
+                            Con.Map(CX, CY) = OTStair
                         Else
                             Con.Map(CX, CY) = OTStone
                         End If
@@ -498,13 +498,13 @@ Partial Public Class MainForm
             End If
             If g = 2 Then
                 'в верх
-                i = 1 + Con.myRnd.Next(Slang)
+                i = 1 + Con.myRnd.Next(PassLength)
                 YS = YE + i
                 If YS > Con.Map.GetUpperBound(0) Then YS = Con.Map.GetUpperBound(0)
                 For CX = XS To XS
                     For CY = YE To YS
                         If CX = 0 Or CX = Con.Map.GetUpperBound(0) Or CY = 0 Or CY = Con.Map.GetUpperBound(0) Then
-                            Con.Map(CX, CY) = ObjectTemp
+                            Con.Map(CX, CY) = OTStair
                         Else
                             Con.Map(CX, CY) = OTStone
                         End If
@@ -514,13 +514,13 @@ Partial Public Class MainForm
             End If
             If g = 3 Then
                 'в право
-                i = 1 + Con.myRnd.Next(Slang)
+                i = 1 + Con.myRnd.Next(PassLength)
                 XE = XS - i
                 If XE < 0 Then XE = 0
                 For CY = YE To YE
                     For CX = XS To XE Step -1
                         If CX = 0 Or CX = Con.Map.GetUpperBound(0) Or CY = 0 Or CY = Con.Map.GetUpperBound(0) Then
-                            Con.Map(CX, CY) = ObjectTemp
+                            Con.Map(CX, CY) = OTStair
                         Else
                             Con.Map(CX, CY) = OTStone
                         End If
@@ -530,13 +530,13 @@ Partial Public Class MainForm
             End If
             If g = 4 Then
                 'в низ
-                i = 1 + Con.myRnd.Next(Slang)
+                i = 1 + Con.myRnd.Next(PassLength)
                 YS = YE - i
                 If YS < 0 Then YS = 0
                 For CX = XS To XS
                     For CY = YE To YS Step -1
                         If CX = 0 Or CX = Con.Map.GetUpperBound(0) Or CY = 0 Or CY = Con.Map.GetUpperBound(0) Then
-                            Con.Map(CX, CY) = ObjectTemp
+                            Con.Map(CX, CY) = OTStair
                         Else
                             Con.Map(CX, CY) = OTStone
                         End If
@@ -550,11 +550,11 @@ Partial Public Class MainForm
             For CX = 0 To Con.Map.GetUpperBound(0)
                 If CY > 0 Then
                     ' Any wall directly above a walkable cell becomes Dwall2. Ring (1 in 10),
-                    ' torch (1 in 10) and chest (1 in 150) are rolled in turn, and a later hit
+                    ' torch (1 in 10) and hint sign (1 in 150) are rolled in turn, and a later hit
                     ' replaces an earlier one.
                     If Con.Map(CX, CY).InMove And TypeOf Con.Map(CX, CY - 1) Is Dwall Then
                         Con.Map(CX, CY - 1) = OTWall2
-                        i = 1 + Con.myRnd.Next(DefaultWall)
+                        i = 1 + Con.myRnd.Next(DefaultRing)
                         If i = 1 Then
                             Con.Map(CX, CY - 1) = OTRing
                             Con.Map(CX, CY - 1).UnderObject = OTWall2
@@ -565,7 +565,7 @@ Partial Public Class MainForm
                             Con.Map(CX, CY - 1).UnderObject = OTWall2
                         End If
 
-                        i = 1 + Con.myRnd.Next(DefaultCheck)
+                        i = 1 + Con.myRnd.Next(DefaultCheat)
                         If i = 1 Then
                             Con.Map(CX, CY - 1) = OTCheat
                             Con.Map(CX, CY - 1).UnderObject = OTWall2
