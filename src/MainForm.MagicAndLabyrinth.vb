@@ -657,18 +657,18 @@ Partial Public Class MainForm
                         XX = 1 + Con.myRnd.Next(Con.Map.GetLength(0) - 3)
                         YY = 1 + Con.myRnd.Next(Con.Map.GetLength(0) - 3)
                         If Con.Map(XX, YY).InMove Then
-                            Dim MyObject As Characters = Con.Quests(Con.NumActiveQuest).TargetBoss
-                            MyObject.Rotate = Characters.RotateC.Right
-                            MyObject.X = XX
-                            MyObject.Y = YY
+                            Dim Boss As Characters = Con.Quests(Con.NumActiveQuest).TargetBoss
+                            Boss.Rotate = Characters.RotateC.Right
+                            Boss.X = XX
+                            Boss.Y = YY
                             ' The boss keeps the tile it covers so KillChar can put that tile back
                             ' or drop loot over it.
-                            MyObject.UnderObject = Con.Map(MyObject.X, MyObject.Y)
-                            Con.Map(MyObject.X, MyObject.Y) = MyObject
+                            Boss.UnderObject = Con.Map(Boss.X, Boss.Y)
+                            Con.Map(Boss.X, Boss.Y) = Boss
                             ' GetLength(0) used as the new upper bound grows the array by exactly
                             ' one; the boss goes into that last slot.
                             ReDim Preserve Con.Characters(Con.Characters.GetLength(0))
-                            Con.Characters(Con.Characters.GetLength(0) - 1) = MyObject
+                            Con.Characters(Con.Characters.GetLength(0) - 1) = Boss
                         Else
                             i = i - 1
                         End If

@@ -3,7 +3,7 @@ Partial Public Class MainForm
 
 #Region "New map"
     Public Sub NewMap(ByVal loaded As Boolean)
-        Dim I, X, Y, KolMap As Integer
+        Dim I, X, Y, MapKind As Integer
         If Con.VisibleAll = False Then
             For X = 0 To Con.MapVisible.GetUpperBound(0)
                 For Y = 0 To Con.MapVisible.GetUpperBound(0)
@@ -26,11 +26,11 @@ Partial Public Class MainForm
         ReDim Con.Characters(-1)
         ReDim Con.MoveObjects(-1)
         ' Next(2) yields 0 or 1, so each layout is picked with equal odds.
-        KolMap = 1 + Con.myRnd.Next(2)
-        If KolMap = 1 Then
+        MapKind = 1 + Con.myRnd.Next(2)
+        If MapKind = 1 Then
             FillLab()
         End If
-        If KolMap = 2 Then
+        If MapKind = 2 Then
             FillMap()
         End If
         Con.MapX = 0
@@ -74,8 +74,8 @@ Partial Public Class MainForm
 
 #Region "Fill map"
     Public Sub FillMap()
-        Dim I, J, X, Y, KolR, KolB, KolC, KolG, Direct As Integer
-        Direct = Con.myRnd.Next(8)
+        Dim I, J, X, Y, KolR, KolB, KolC, KolG, RockCount As Integer
+        RockCount = Con.myRnd.Next(8)
         KolB = Con.myRnd.Next(8)
         KolC = Con.myRnd.Next(8)
         KolG = Con.myRnd.Next(29)
@@ -88,10 +88,10 @@ Partial Public Class MainForm
         Con.DefaultBackObject = BackCount(Con.myRnd.Next(BackCount.GetLength(0)))
         PicBoxBackImage()
 
-        ' About one unit per hundred cells; for n = 40, KolR = 16, so Direct becomes 0..6, KolB
-        ' and KolC at most 112, and KolG at most 448.
+        ' About one unit per hundred cells; for n = 40, KolR = 16, so RockCount becomes 0..6,
+        ' KolB and KolC at most 112, and KolG at most 448.
         KolR = CInt(Con.Map.GetLength(0) * Con.Map.GetLength(0) / 100)
-        Direct = CInt(KolR * Direct / 20)
+        RockCount = CInt(KolR * RockCount / 20)
         KolB = KolR * KolB
         KolC = KolR * KolC
         KolG = KolR * KolG
@@ -103,7 +103,7 @@ Partial Public Class MainForm
 
         Dim Kolx, Koly, tmp1 As Integer
         Kolx = 3 : Koly = 3
-        For I = 1 To Direct
+        For I = 1 To RockCount
             ' The origin lies in 2..n-5, so a 3x3 rock block ends by n-3 and stays inside the
             ' frame.
             tmp1 = 2 + Con.myRnd.Next(Con.Map.GetLength(0) - Kolx - 3)
@@ -366,16 +366,16 @@ Partial Public Class MainForm
                     X = 1 + Con.myRnd.Next(Con.Map.GetLength(0) - 3)
                     Y = 1 + Con.myRnd.Next(Con.Map.GetLength(0) - 3)
                     If Con.Map(X, Y).InMove = True And Not TypeOf Con.Map(X, Y) Is QuestsClass Then
-                        Dim Ott As Characters = Con.Quests(Con.NumActiveQuest).TargetBoss
-                        Ott.Rotate = Characters.RotateC.Right
-                        Ott.X = X
-                        Ott.Y = Y
+                        Dim Boss As Characters = Con.Quests(Con.NumActiveQuest).TargetBoss
+                        Boss.Rotate = Characters.RotateC.Right
+                        Boss.X = X
+                        Boss.Y = Y
                         ' The boss remembers the tile it covers before taking its place.
-                        Ott.UnderObject = Con.Map(Ott.X, Ott.Y)
-                        Con.Map(Ott.X, Ott.Y) = Ott
+                        Boss.UnderObject = Con.Map(Boss.X, Boss.Y)
+                        Con.Map(Boss.X, Boss.Y) = Boss
 
                         ReDim Preserve Con.Characters(Con.Characters.GetLength(0))
-                        Con.Characters(Con.Characters.GetLength(0) - 1) = Ott
+                        Con.Characters(Con.Characters.GetLength(0) - 1) = Boss
                     Else
                         I -= 1
                     End If
