@@ -10,20 +10,18 @@ Partial Public Class MainForm
         ' All river tiles share this single Water instance, so any state changed on one tile shows
         ' on every river tile.
         Dim Water1 As New Water
-        Dim UpX As Integer
-        Dim DownX As Integer
-        Dim LeftX As Integer
-        Dim RightX As Integer
+        Dim RiverX As Integer
+        Dim RunEnd As Integer
         Dim Length As Integer
         Dim RandWay As Integer
         Dim I As Integer
         Dim J As Integer
         Dim StepLen As Integer
-        Dim tempInt As Integer
-        tempInt = 0
+        Dim RiverY As Integer
+        RiverY = 0
         ' Next(ub - 2) gives 0 to ub - 3, so the river starts at a first index of 1 to ub - 2,
-        ' clear of both edges; tempInt is the position along the second index and starts at 0.
-        LeftX = 1 + Con.myRnd.Next(Con.Map.GetUpperBound(0) - 2)
+        ' clear of both edges; RiverY is the position along the second index and starts at 0.
+        RiverX = 1 + Con.myRnd.Next(Con.Map.GetUpperBound(0) - 2)
         Length = 3
         ' Each pass lays one straight run in a random direction; only direction 2 can end the
         ' loop, once the run reaches the last second index.
@@ -31,52 +29,52 @@ Partial Public Class MainForm
             ' RandWay is 1 to 4; a 4 lays nothing on that pass.
             RandWay = 1 + Con.myRnd.Next(4)
             If RandWay = 1 Then
-                ' StepLen is 1 to Length (1 to 3). Example: LeftX 5, StepLen 2 fills 5 to 7 on the
-                ' current row, and LeftX becomes 7.
+                ' StepLen is 1 to Length (1 to 3). Example: RiverX 5, StepLen 2 fills 5 to 7 on the
+                ' current row, and RiverX becomes 7.
                 StepLen = 1 + Con.myRnd.Next(Length)
-                DownX = LeftX + StepLen
+                RunEnd = RiverX + StepLen
                 ' Clamped so the run stops at the last index instead of overflowing the array.
-                If DownX > Con.Map.GetUpperBound(0) Then DownX = Con.Map.GetUpperBound(0)
-                I = tempInt
-                For J = LeftX To DownX
+                If RunEnd > Con.Map.GetUpperBound(0) Then RunEnd = Con.Map.GetUpperBound(0)
+                I = RiverY
+                For J = RiverX To RunEnd
                     Con.Map(J, I) = Water1
                 Next J
-                LeftX = DownX
+                RiverX = RunEnd
             End If
             If RandWay = 2 Then
                 StepLen = 1 + Con.myRnd.Next(Length)
-                RightX = tempInt + StepLen
-                If RightX > Con.Map.GetUpperBound(0) Then RightX = Con.Map.GetUpperBound(0)
-                J = LeftX
+                RunEnd = RiverY + StepLen
+                If RunEnd > Con.Map.GetUpperBound(0) Then RunEnd = Con.Map.GetUpperBound(0)
+                J = RiverX
                 ' The run starts on the tile the previous run ended on, so the river stays
                 ' connected.
-                For I = tempInt To RightX
+                For I = RiverY To RunEnd
                     Con.Map(J, I) = Water1
                 Next I
-                tempInt = RightX
-                If tempInt >= Con.Map.GetUpperBound(0) Then Exit Do
+                RiverY = RunEnd
+                If RiverY >= Con.Map.GetUpperBound(0) Then Exit Do
             End If
             If RandWay = 41 Then
                 StepLen = 1 + Con.myRnd.Next(Length)
-                UpX = tempInt - StepLen
-                If UpX < 0 Then UpX = 0
-                J = LeftX
-                For I = tempInt To UpX Step -1
+                RunEnd = RiverY - StepLen
+                If RunEnd < 0 Then RunEnd = 0
+                J = RiverX
+                For I = RiverY To RunEnd Step -1
                     Con.Map(J, I) = Water1
                 Next I
-                tempInt = UpX
+                RiverY = RunEnd
 
             End If
             If RandWay = 3 Then
                 StepLen = 1 + Con.myRnd.Next(Length)
-                RightX = LeftX - StepLen
+                RunEnd = RiverX - StepLen
                 ' Clamped at 0 so a leftward run stops at the map edge.
-                If RightX < 0 Then RightX = 0
-                I = tempInt
-                For J = LeftX To RightX Step -1
+                If RunEnd < 0 Then RunEnd = 0
+                I = RiverY
+                For J = RiverX To RunEnd Step -1
                     Con.Map(J, I) = Water1
                 Next J
-                LeftX = RightX
+                RiverX = RunEnd
             End If
         Loop
     End Sub
