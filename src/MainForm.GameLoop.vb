@@ -240,107 +240,107 @@ Partial Public Class MainForm
     ''' Returns Nothing for types with no match. Checks run in order and a later match overwrites an
     ''' earlier one.
     ''' </summary>
-    Function GetImageByObject(ByVal ObjectName As Unit)
+    Function GetImageByObject(ByVal Obj As Unit)
         Dim ImageN '– переменная, которая будет хранить возвращаемое
-        If TypeOf ObjectName Is Characters Then
-            Dim ObjectX As Characters = ObjectName
+        If TypeOf Obj Is Characters Then
+            Dim Character As Characters = Obj
             'Враг1
-            If TypeOf ObjectX Is Enemy1 Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_wolfright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_wolfleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_wolfup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_wolfdown
+            If TypeOf Character Is Enemy1 Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_wolfright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_wolfleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_wolfup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_wolfdown
             End If
             'Враг3
-            If TypeOf ObjectX Is Enemy3 Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_turanright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_turanleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_turanup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_turandown
+            If TypeOf Character Is Enemy3 Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_turanright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_turanleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_turanup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_turandown
             End If
             'Враг2
-            If TypeOf ObjectX Is Enemy2 Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_magright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_magleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_magup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_magdown
+            If TypeOf Character Is Enemy2 Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_magright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_magleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_magup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_magdown
             End If
             'Враг4
-            If TypeOf ObjectX Is Enemy4 Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_snakeright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_snakeleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_snakeup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_snakedown
+            If TypeOf Character Is Enemy4 Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_snakeright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_snakeleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_snakeup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_snakedown
             End If
             'Враг6
-            If TypeOf ObjectX Is Enemy6 Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_ratright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_ratleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_ratup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_ratdown
+            If TypeOf Character Is Enemy6 Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_ratright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_ratleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_ratup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_ratdown
             End If
             'Герой
-            If TypeOf ObjectX Is Hero Then
-                If ObjectX.Rotate = Characters.RotateC.Right Then ImageN = Im_heroright
-                If ObjectX.Rotate = Characters.RotateC.Left Then ImageN = Im_heroleft
-                If ObjectX.Rotate = Characters.RotateC.Up Then ImageN = Im_heroup
-                If ObjectX.Rotate = Characters.RotateC.Down Then ImageN = Im_herodown
+            If TypeOf Character Is Hero Then
+                If Character.Rotate = Characters.RotateC.Right Then ImageN = Im_heroright
+                If Character.Rotate = Characters.RotateC.Left Then ImageN = Im_heroleft
+                If Character.Rotate = Characters.RotateC.Up Then ImageN = Im_heroup
+                If Character.Rotate = Characters.RotateC.Down Then ImageN = Im_herodown
             End If
             'Паук!
-            If TypeOf ObjectName Is Enemy5 Then
+            If TypeOf Obj Is Enemy5 Then
                 ImageN = Im_pauk
             End If
         Else
-            If TypeOf ObjectName Is Rock Then ImageN = Im_rock
-            If TypeOf ObjectName Is Growth Then ImageN = Im_growth
-            If TypeOf ObjectName Is Green Then ImageN = Im_green
-            If TypeOf ObjectName Is Cust Then ImageN = Im_Cust
-            If TypeOf ObjectName Is Wallv Then ImageN = Im_wallv
-            If TypeOf ObjectName Is Wallg Then ImageN = Im_wallg
-            If TypeOf ObjectName Is Wallc Then ImageN = Im_wallc
-            If TypeOf ObjectName Is Back1 Then ImageN = Im_Back1
-            If TypeOf ObjectName Is Back2 Then ImageN = Im_Back2
-            If TypeOf ObjectName Is Back3 Then ImageN = Im_Back3
-            If TypeOf ObjectName Is Back4 Then ImageN = Im_Back4
-            If TypeOf ObjectName Is Back5 Then ImageN = Im_Back5
-            If TypeOf ObjectName Is Door Then ImageN = Im_door
-            If TypeOf ObjectName Is Life Then ImageN = Im_life
-            If TypeOf ObjectName Is Pill Then ImageN = Im_pill
-            If TypeOf ObjectName Is Magic Then ImageN = Im_magic
-            If TypeOf ObjectName Is Gold Then ImageN = Im_gold
-            If TypeOf ObjectName Is Ammo1 Then ImageN = Im_ammo1
-            If TypeOf ObjectName Is Ammo2 Then ImageN = Im_ammo2
-            If TypeOf ObjectName Is Ammo3 Then ImageN = Im_ammo3
-            If TypeOf ObjectName Is Shield1 Then ImageN = Im_shield1
-            If TypeOf ObjectName Is Magic1 Then ImageN = Im_magic1
-            If TypeOf ObjectName Is Magic2 Then ImageN = Im_magic2
-            If TypeOf ObjectName Is Magic3 Then ImageN = Im_magic3
-            If TypeOf ObjectName Is Magic4 Then ImageN = Im_magic4
-            If TypeOf ObjectName Is Bld1 Then ImageN = Im_bld1
-            If TypeOf ObjectName Is Hole Then ImageN = Im_hole1
-            If TypeOf ObjectName Is QuestsClass Then ImageN = Im_quest
-            If TypeOf ObjectName Is pyrc Then ImageN = Im_pyrc
-            If TypeOf ObjectName Is pyrcc Then ImageN = Im_pyrcc
-            If TypeOf ObjectName Is pyrgb Then ImageN = Im_pyrgb
-            If TypeOf ObjectName Is pyrrb Then ImageN = Im_pyrrb
-            If TypeOf ObjectName Is pyrrt Then ImageN = Im_pyrrt
-            If TypeOf ObjectName Is pyrvl Then ImageN = Im_pyrvl
-            If TypeOf ObjectName Is pyrvr Then ImageN = Im_pyrvr
-            If TypeOf ObjectName Is Inpyr Then ImageN = Im_inpyr
-            If TypeOf ObjectName Is Home Then ImageN = Im_home
-            If TypeOf ObjectName Is ShopClass Then ImageN = Im_shop
-            If TypeOf ObjectName Is Wall Then ImageN = Im_wall
+            If TypeOf Obj Is Rock Then ImageN = Im_rock
+            If TypeOf Obj Is Growth Then ImageN = Im_growth
+            If TypeOf Obj Is Green Then ImageN = Im_green
+            If TypeOf Obj Is Cust Then ImageN = Im_Cust
+            If TypeOf Obj Is Wallv Then ImageN = Im_wallv
+            If TypeOf Obj Is Wallg Then ImageN = Im_wallg
+            If TypeOf Obj Is Wallc Then ImageN = Im_wallc
+            If TypeOf Obj Is Back1 Then ImageN = Im_Back1
+            If TypeOf Obj Is Back2 Then ImageN = Im_Back2
+            If TypeOf Obj Is Back3 Then ImageN = Im_Back3
+            If TypeOf Obj Is Back4 Then ImageN = Im_Back4
+            If TypeOf Obj Is Back5 Then ImageN = Im_Back5
+            If TypeOf Obj Is Door Then ImageN = Im_door
+            If TypeOf Obj Is Life Then ImageN = Im_life
+            If TypeOf Obj Is Pill Then ImageN = Im_pill
+            If TypeOf Obj Is Magic Then ImageN = Im_magic
+            If TypeOf Obj Is Gold Then ImageN = Im_gold
+            If TypeOf Obj Is Ammo1 Then ImageN = Im_ammo1
+            If TypeOf Obj Is Ammo2 Then ImageN = Im_ammo2
+            If TypeOf Obj Is Ammo3 Then ImageN = Im_ammo3
+            If TypeOf Obj Is Shield1 Then ImageN = Im_shield1
+            If TypeOf Obj Is Magic1 Then ImageN = Im_magic1
+            If TypeOf Obj Is Magic2 Then ImageN = Im_magic2
+            If TypeOf Obj Is Magic3 Then ImageN = Im_magic3
+            If TypeOf Obj Is Magic4 Then ImageN = Im_magic4
+            If TypeOf Obj Is Bld1 Then ImageN = Im_bld1
+            If TypeOf Obj Is Hole Then ImageN = Im_hole1
+            If TypeOf Obj Is QuestsClass Then ImageN = Im_quest
+            If TypeOf Obj Is pyrc Then ImageN = Im_pyrc
+            If TypeOf Obj Is pyrcc Then ImageN = Im_pyrcc
+            If TypeOf Obj Is pyrgb Then ImageN = Im_pyrgb
+            If TypeOf Obj Is pyrrb Then ImageN = Im_pyrrb
+            If TypeOf Obj Is pyrrt Then ImageN = Im_pyrrt
+            If TypeOf Obj Is pyrvl Then ImageN = Im_pyrvl
+            If TypeOf Obj Is pyrvr Then ImageN = Im_pyrvr
+            If TypeOf Obj Is Inpyr Then ImageN = Im_inpyr
+            If TypeOf Obj Is Home Then ImageN = Im_home
+            If TypeOf Obj Is ShopClass Then ImageN = Im_shop
+            If TypeOf Obj Is Wall Then ImageN = Im_wall
 
-            If TypeOf ObjectName Is Teleport Then ImageN = Im_teleport
-            If TypeOf ObjectName Is Dwall Then ImageN = Im_dwall
-            If TypeOf ObjectName Is Dwall2 Then ImageN = Im_dwall2
-            If TypeOf ObjectName Is Dring Then ImageN = Im_dring
-            If TypeOf ObjectName Is Dstone Then ImageN = Im_dstone
-            If TypeOf ObjectName Is Dtorch Then ImageN = Im_dtorch
-            If TypeOf ObjectName Is Fire Then ImageN = Im_fire
-            If TypeOf ObjectName Is Stair Then ImageN = Im_stair
-            If TypeOf ObjectName Is Water Then ImageN = Im_water
-            If TypeOf ObjectName Is Dcheat Then ImageN = Im_dcheat
+            If TypeOf Obj Is Teleport Then ImageN = Im_teleport
+            If TypeOf Obj Is Dwall Then ImageN = Im_dwall
+            If TypeOf Obj Is Dwall2 Then ImageN = Im_dwall2
+            If TypeOf Obj Is Dring Then ImageN = Im_dring
+            If TypeOf Obj Is Dstone Then ImageN = Im_dstone
+            If TypeOf Obj Is Dtorch Then ImageN = Im_dtorch
+            If TypeOf Obj Is Fire Then ImageN = Im_fire
+            If TypeOf Obj Is Stair Then ImageN = Im_stair
+            If TypeOf Obj Is Water Then ImageN = Im_water
+            If TypeOf Obj Is Dcheat Then ImageN = Im_dcheat
 
         End If
         GetImageByObject = ImageN
