@@ -13,8 +13,8 @@ Public Class About
     Public TextViewer1 As New TextViewer()
     Private Sub About_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Con.AppName
-        Me.Left = MyMainForm.Left + (MyMainForm.Width - Width) / 2
-        Me.Top = MyMainForm.Top + (MyMainForm.Height - Height) / 2
+        Me.Left = myMainForm.Left + (myMainForm.Width - Width) / 2
+        Me.Top = myMainForm.Top + (myMainForm.Height - Height) / 2
         Label1.Text = Strings.About
 
     TextViewer1.Parent = Me

@@ -1,5 +1,5 @@
 Imports Attribute.MainForm
-Imports System.math
+Imports System.Math
 
 Public Class InventoryInfo
     Private Sub InventoryInfo_Load( _

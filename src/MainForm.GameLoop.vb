@@ -70,7 +70,7 @@ Partial Public Class MainForm
     Private Sub PictureBox2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PictureBox2.Paint
         If Not Con.Map Is Nothing Then
             Dim ZX, ZY As Single 'Коэфициенты сжатия
-            Dim xZ, yZ As Integer 'Ширина и высота квадратика
+            Dim xz, yz As Integer 'Ширина и высота квадратика
             Dim Hero1 As New SolidBrush(Color.Red)
             Dim Black1 As New SolidBrush(Color.Black)
             Dim Gray1 As New SolidBrush(Color.Gray)

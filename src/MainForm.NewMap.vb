@@ -21,7 +21,7 @@ Partial Public Class MainForm
         ' Reseeding from Con.RandValue makes every later draw depend only on that seed, so the
         ' same seed rebuilds the same area.
         Con.myRnd = New Random(Con.RandValue)
-        SLog.randCityName()
+        Slog.randCityName()
         ' Empty arrays (length 0), so the ReDim Preserve appends below start counting from zero.
         ReDim Con.Characters(-1)
         ReDim Con.MoveObjects(-1)
