@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 9 and 10: the hero's attack and what the enemies do each tick.
+''' The hero's attack and what the enemies do each tick.
 ''' </summary>
 Public Class FightTests
     <Fact>

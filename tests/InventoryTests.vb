@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 13 and 14: the Inventory and Shop windows.
+''' The Inventory and Shop windows.
 ''' </summary>
 Public Class InventoryTests
     Private Shared Sub Carry(ByVal ParamArray Items As Objects())

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 12: the active spell, cast with Ctrl.
+''' The active spell, cast with Ctrl.
 ''' </summary>
 Public Class MagicTests
     Private Shared Function Learn(ByVal Spell As ObjectMagic) As ObjectMagic

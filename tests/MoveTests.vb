@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 7, 8, 23 and 24: moving the hero, travelling between areas, finding him and the mini-map.
+''' Moving the hero, travelling between areas, finding him and the mini-map.
 ''' </summary>
 Public Class MoveTests
     <Fact>

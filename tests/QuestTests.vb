@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 17 and 18: the hint in a labyrinth wall and the chain of quests.
+''' The hint in a labyrinth wall and the chain of quests.
 ''' </summary>
 Public Class QuestTests
     Private Shared Function Where(ByVal U As Unit) As Point

@@ -1,6 +1,5 @@
 ''' <summary>
-''' Jobs 3, 4 and 11: the game is saved when the hero leaves an area, restored from the menu and
-''' after his death.
+''' The game is saved when the hero leaves an area, restored from the menu and after his death.
 ''' </summary>
 Public Class SaveTests
     Private Shared Sub LeaveRight()

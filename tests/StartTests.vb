@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 1, 2 and 6: start, new game and exit, and the areas the start builds.
+''' Start, new game and exit, and the areas the start builds.
 ''' </summary>
 Public Class StartTests
     <Fact>

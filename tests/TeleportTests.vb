@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job 15: the teleport, 15 gold a step.
+''' The teleport, 15 gold a step.
 ''' </summary>
 Public Class TeleportTests
     Private Shared Function Teleport(ByVal Answer As Action(Of TeleportForm)) As List(Of Form)

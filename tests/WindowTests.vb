@@ -1,6 +1,5 @@
 ''' <summary>
-''' Jobs 5, 16, 19 to 22 and 25: preferences, info, history, help, about, registration, sound and
-''' buttons.
+''' Preferences, info, history, help, about, registration, sound and buttons.
 ''' </summary>
 Public Class WindowTests
     <Fact>
